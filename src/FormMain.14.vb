@@ -240,6 +240,29 @@ Partial Public Class FormMain
         saveProj()
     End Sub
 
+    ''' <summary>
+    ''' Opens or creates the project of a subtitle file as Open_CreateTextProj does for a script:
+    ''' the project folder "&lt;file&gt;(pt)\" beside it, shown in tbxProj, with its TitleFolder.
+    ''' </summary>
+    Private Sub Open_CreateSrtProj(ByVal fileName As String)
+        theFileName = getFileName_From_TotalPath(fileName, "\")
+        theFilePath = Mid(fileName, 1, fileName.Length - theFileName.Length)
+
+        Dim theProjPath As String = theFilePath & theFileName & "(pt)\"
+        Me.tbxSrt.Text = fileName
+        Me.tbxProj.Text = theProjPath
+
+        If System.IO.Directory.Exists(theProjPath & "TitleFolder\") = True Then
+            openProj()
+        Else
+            System.IO.Directory.CreateDirectory(theProjPath & "TitleFolder\")
+            Me.tbxTitleFolder.Text = theProjPath & "TitleFolder\"
+        End If
+        Me.tbxProcessing.Text = ""
+        theProcessStep = "0000"
+        saveProj()
+    End Sub
+
     Private Sub btnTitles_Click(sender As System.Object, e As System.EventArgs)
         Using theDialog As FolderBrowserDialog = New FolderBrowserDialog()
             theDialog.Description = "请选择文件夹"

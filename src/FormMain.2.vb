@@ -8,6 +8,17 @@ Partial Public Class FormMain
     Inherits System.Windows.Forms.Form
 
     Public theRootURL As String = "https://www.vendor-site.example/"
+    ' Routes under theRootURL that PiceToText2 uploads a piece to, asks for its words and has it
+    ' deleted by.
+    Public theIATRemoteURL As String = "IATRemote"
+    Public theReceiveCompleteRemoteURL As String = "ReceiveComplete"
+    Public theDel_RemoteFileURL As String = "Del_RemoteFile"
+    ' The folder under the project folder that holds the pieces and their words.
+    Dim theWavDir As String = "\Wav\"
+    ' The converter beside the exe, as in SplitAudioToPice2.
+    Dim yyyyUCompoentPath As String = "\broken.mp4"
+    ' Hidden strings of the message boxes; their text cannot be had, so they are declared empty.
+    Dim faneal, ia, ja, l As String
 
     Public theProcessStep As String = "0"
 

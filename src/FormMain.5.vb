@@ -134,7 +134,7 @@ Partial Public Class FormMain
         Dim APP_ID As String = "YOUR_APP_ID"
         Dim API_KEY As String = "YOUR_API_KEY"
         Dim SECRET_KEY As String = "YOUR_SECRET_KEY"
-        Dim client As New Baidu.Aip.Speech.Asr(API_KEY, SECRET_KEY)
+        Dim client As New Baidu.Aip.Speech.Asr(APP_ID, API_KEY, SECRET_KEY)
         ' Overridden to 120000 ms, two minutes, before each request.
         client.Timeout = 6000
         Dim theFiles As String() = Directory.GetFiles(Trim(Me.tbxWav.Text) & "_Pice")

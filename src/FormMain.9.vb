@@ -87,7 +87,7 @@ Partial Public Class FormMain
 				strDetect = "UTF-8"
 			End If
 
-			Dim enc As Text.Encoding = Text.Encoding.GetEncoding(strDetect)
+			Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(strDetect)
 			'获取字符串
 			Dim sr2 As New System.IO.StreamReader(tbxTextHand.Text, enc)
 			Dim theTextString As String

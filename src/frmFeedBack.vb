@@ -1,0 +1,2 @@
+Public Class frmFeedBack
+End Class

@@ -1,0 +1,2 @@
+Public Class frmUpdate
+End Class
