@@ -20,13 +20,13 @@ Partial Public Class FormMain
         Dim theProjName As String
 
         If cbxMode_Auto.Checked = True Or cbxMode_Mix.Checked = True Then
-            theProjName = tbxWav.Text + "\" + Publics.getFileName_From_TotalPath(tbxWav.Text, ".wav") + ".popproj"
+            theProjName = tbxWav.Text + ".proj\" + Publics.getFileName_From_TotalPath(tbxWav.Text, ".wav") + ".popproj"
         Else
             If cbxMode_Hand.Checked = True Then
-                theProjName = tbxTextHand.Text + "\" + Publics.getFileName_From_TotalPath(tbxTextHand.Text, ".wav") + ".popproj"
+                theProjName = tbxTextHand.Text + "(pt)\" + Publics.getFileName_From_TotalPath(tbxTextHand.Text, ".wav") + ".popproj"
             Else
                 If cbxMode_Srt.Checked = True Then
-                    theProjName = tbxTextHand.Text + "\" + Publics.getFileName_From_TotalPath(tbxSrt.Text, ".wav") + ".popproj"
+                    theProjName = tbxSrt.Text + "(pt)\" + Publics.getFileName_From_TotalPath(tbxSrt.Text, ".wav") + ".popproj"
                 End If
             End If
         End If
@@ -74,10 +74,12 @@ Partial Public Class FormMain
     Private Sub openProj()
         Dim theProjName As String
 
-        If cbxMode_Auto.Checked = True Then
-            theProjName = tbxWav.Text + "\" + Publics.getFileName_From_TotalPath(tbxWav.Text, ".wav") + ".popproj"
+        If cbxMode_Auto.Checked = True Or cbxMode_Mix.Checked = True Then
+            theProjName = tbxWav.Text + ".proj\" + Publics.getFileName_From_TotalPath(tbxWav.Text, ".wav") + ".popproj"
+        ElseIf cbxMode_Srt.Checked = True Then
+            theProjName = tbxSrt.Text + "(pt)\" + Publics.getFileName_From_TotalPath(tbxSrt.Text, ".wav") + ".popproj"
         Else
-            theProjName = tbxTextHand.Text + "\" + Publics.getFileName_From_TotalPath(tbxTextHand.Text, ".wav") + ".popproj"
+            theProjName = tbxTextHand.Text + "(pt)\" + Publics.getFileName_From_TotalPath(tbxTextHand.Text, ".wav") + ".popproj"
         End If
         If File.Exists(theProjName) = True Then
             Dim trText As StreamReader = New StreamReader(theProjName)
@@ -129,7 +131,7 @@ Partial Public Class FormMain
 
         Dim theProjFolder As String
         Dim theProjFileNameWithOutExName As String
-        theProjFolder = theFilePath + theFileName + "\"
+        theProjFolder = theFilePath + theFileName + ".proj\"
         theProjFileNameWithOutExName = theFileNameNoEx
 
         Directory.CreateDirectory(theProjFolder)
@@ -147,7 +149,7 @@ Partial Public Class FormMain
         saveProj()
     End Sub
 
-    Private Sub FormMain_Disposed(sender As Object, e As EventArgs)
+    Private Sub FormMain_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
         Dim theRestClient As RestClient
         theRestClient = New RestClient
         Dim theRestReuest As RestRequest
@@ -160,7 +162,7 @@ Partial Public Class FormMain
     Private Sub FormMain_FormClosing(sender As Object, e As FormClosingEventArgs)
     End Sub
 
-    Private Sub FormMain_Load(sender As Object, e As EventArgs)
+    Private Sub FormMain_Load(sender As Object, e As EventArgs) Handles Me.Load
         tbxWav.AllowDrop = True
         tbxTextHand.AllowDrop = True
         tbxSrt.AllowDrop = True

@@ -148,8 +148,17 @@ Partial Public Class FormMain
     End Sub
 
 
-    Private Sub rdbLangu_Pu_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub rdbLangu_Pu_CheckedChanged(sender As Object, e As EventArgs) Handles rdbLangu_Pu.CheckedChanged
 
+    End Sub
+
+    ''' <summary>
+    ''' Choosing the speech language clears progress and saves the project, as the other options do.
+    ''' </summary>
+    Private Sub rdbLangu_Click(sender As Object, e As EventArgs) Handles rdbLangu_Pu.Click, rdbLangu_En.Click
+        tbxProcessing.Text = ""
+        theProcessStep = "0"
+        saveProj()
     End Sub
 
     Private Sub rdbLangu_Do_CheckedChanged(sender As Object, e As EventArgs) Handles rdbLangu_Do.CheckedChanged
@@ -307,23 +316,23 @@ Partial Public Class FormMain
             Face02 = False
             Face01Face02 = False
 
-            If IO.File.Exists(theTitleProjPath & theFileName & ".proj") = True Then
+            If IO.File.Exists(theTitleProjPath & theFileName & ".popproj") = True Then
                 proj01 = True
             End If
 
-            If IO.Directory.Exists(theTitleProjPath & "split") = True Then
+            If IO.Directory.Exists(theTitleProjPath & "paras") = True Then
                 TitleTxt01 = True
             End If
-            If IO.Directory.Exists(theTitleProjPath & "Txt") = True Then
+            If IO.Directory.Exists(theTitleProjPath & "hands") = True Then
                 Subtitles01 = True
             End If
-            If IO.Directory.Exists(theTitleProjPath & "Subtitles") = True Then
+            If IO.Directory.Exists(theTitleProjPath & "titles") = True Then
                 Face01 = True
             End If
-            If IO.Directory.Exists(theTitleProjPath & "Adjust_Text") = True Then
+            If IO.Directory.Exists(theTitleProjPath & "srtFiles") = True Then
                 Face02 = True
             End If
-            ' An existing folder is reopened only when the .proj file and all four subfolders are
+            ' An existing folder is reopened only when the .popproj file and all four subfolders are
             ' present; if any one is missing, the UI is reset instead.
             If proj01 = True And TitleTxt01 = True And Subtitles01 = True And Face01 = True And Face02 = True Then
                 Face01Face02 = True
@@ -394,7 +403,7 @@ Partial Public Class FormMain
                 ' backslash. The audio box wins over the text box when both are filled.
                 Process.Start(tbxWav.Text & ".proj")
             ElseIf Trim(tbxTextHand.Text) <> "" Then
-                Process.Start(tbxTextHand.Text & ".proj")
+                Process.Start(tbxTextHand.Text & "(pt)")
             Else
                 If cbxUILanguage.Checked = True Then
                     MsgBox("需要载入一个音频文件或者标题文本文件，才能说得上打开项目文件夹！", vbOKOnly, "设置信息")

@@ -107,7 +107,7 @@ Partial Public Class FormMain
         thePicDialog.Filter = "封面标题模板文件(*.psd,*.NGPT)|*.psd; *.NGPT"
         thePicDialog.ShowDialog()
 
-        If Microsoft.VisualBasic.Right(thePicDialog.FileName, 5) = "psd" Then
+        If Microsoft.VisualBasic.Right(thePicDialog.FileName, 4) = ".psd" Then
             Me.rdbPrSc.Checked = True
             Me.tbxTempleteTitleFile.Text = thePicDialog.FileName
 
@@ -149,6 +149,25 @@ Partial Public Class FormMain
             If theTHeDialog.FileName <> "" Then
                 Open_CreateTextProj(theTHeDialog.FileName)
                 saveProj()
+            End If
+
+            Me.tbxProcessing.Text = ""
+            theProcessStep = "0000"
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Picks a subtitle file as btnText2_Click picks a script, then opens or creates its project.
+    ''' </summary>
+    Private Sub btnSrt_Click(sender As System.Object, e As System.EventArgs) Handles btnSrt.Click
+        Try
+            Dim theTHeDialog As OpenFileDialog = New OpenFileDialog()
+            theTHeDialog.Filter = "字幕文件(*.srt)|*.srt"
+            theTHeDialog.ShowDialog()
+
+            If theTHeDialog.FileName <> "" Then
+                Open_CreateSrtProj(theTHeDialog.FileName)
             End If
 
             Me.tbxProcessing.Text = ""
@@ -203,6 +222,7 @@ Partial Public Class FormMain
             ' The empty .lrc file is created at once because its presence is one of the two checks
             ' that lets a later open reuse this folder.
             System.IO.File.CreateText(theProjPath & theFileName & ".lrc").Dispose()
+            System.IO.File.CreateText(theProjPath & theFileName & ".popproj").Dispose()
 
             Me.tbxTitleFolder.Text = theProjPath & "TitleFolder\"
             Me.tbxProcessing.Text = ""
@@ -256,6 +276,7 @@ Partial Public Class FormMain
             openProj()
         Else
             System.IO.Directory.CreateDirectory(theProjPath & "TitleFolder\")
+            System.IO.File.CreateText(theProjPath & theFileName & ".popproj").Dispose()
             Me.tbxTitleFolder.Text = theProjPath & "TitleFolder\"
         End If
         Me.tbxProcessing.Text = ""

@@ -75,7 +75,7 @@ Partial Public Class FormMain
         pgbProcessing_Value_Float = pgbProcessing.Value
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs)
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim client = New RestClient()
         Dim request = New RestRequest(theRootURL & "user/upgrageBBS", Method.POST)
         request.AddHeader("Authorization", "Bearer abc")
@@ -147,7 +147,7 @@ Partial Public Class FormMain
         theProcessStep = "0"
     End Sub
 
-    Private Sub cbxMode_Auto_Click(sender As Object, e As EventArgs) Handles cbxMode_Auto.Click
+    Private Sub cbxMode_Auto_Click(sender As Object, e As EventArgs) Handles cbxMode_Auto.Click, cbxMode_Mix.Click, cbxMode_Srt.Click
         btnText2.Enabled = True
         tbxTextHand.Enabled = True
         If Trim(tbxWav.Text) <> "" Then saveProj()
@@ -186,6 +186,16 @@ Partial Public Class FormMain
         theProcessStep = "0"
         saveProj()
 
+    End Sub
+
+    Private Sub cbxReRecognite_Click(sender As Object, e As EventArgs) Handles cbxReRecognite.Click
+        tbxProcessing.Text = ""
+        theProcessStep = "0"
+        saveProj()
+    End Sub
+
+    Private Sub btnReset_Click(sender As Object, e As EventArgs) Handles btnReset.Click
+        resetUI()
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnTut.Click
@@ -233,7 +243,7 @@ Partial Public Class FormMain
 
     End Sub
 
-    Private Sub cbxMode_Hand_CheckedChanged_1(sender As Object, e As EventArgs)
+    Private Sub cbxMode_Hand_CheckedChanged_1(sender As Object, e As EventArgs) Handles cbxMode_Hand.CheckedChanged
 
     End Sub
 
@@ -374,7 +384,7 @@ Partial Public Class FormMain
     Private Sub FormMain_Resize(sender As Object, e As EventArgs)
 
     End Sub
-    Private Sub FormMain_Shown(sender As Object, e As EventArgs)
+    Private Sub FormMain_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         wbsBBS.Refresh()
 
         ' resetProj runs before openCount, so the loaded language and login values are not
@@ -389,7 +399,7 @@ Partial Public Class FormMain
 
     End Sub
 
-    Private Sub rdbLangu_En_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub rdbLangu_En_CheckedChanged(sender As Object, e As EventArgs) Handles rdbLangu_En.CheckedChanged
 
 
     End Sub

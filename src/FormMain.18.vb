@@ -93,7 +93,7 @@ Partial Public Class FormMain
     Private Sub tbxTitleExLong_TextChanged(sender As Object, e As EventArgs) Handles tbxTitleExLong.TextChanged
     End Sub
 
-    Private Sub tbxRate_LostFocus(sender As Object, e As EventArgs) Handles tbxRate.LostFocus
+    Private Sub tbxRate_LostFocus(sender As Object, e As EventArgs) Handles tbxRate.LostFocus, tbxHeight.LostFocus, tbxWidth.LostFocus, tbxTxtLen.LostFocus
         tbxProcessing.Text = ""
         theProcessStep = "0"
         saveProj()
@@ -107,6 +107,10 @@ Partial Public Class FormMain
 
     Private Sub tbxWav_TextChanged(sender As Object, e As EventArgs) Handles tbxWav.TextChanged
         cbxMode_Auto.Checked = True
+    End Sub
+
+    Private Sub tbxSrt_TextChanged(sender As Object, e As EventArgs) Handles tbxSrt.TextChanged
+        cbxMode_Srt.Checked = True
     End Sub
 
     Private Sub Button1_Click_2(sender As Object, e As EventArgs)
@@ -175,7 +179,7 @@ Partial Public Class FormMain
     Private Sub rdbPrSc_CheckedChanged(sender As Object, e As EventArgs) Handles rdbPrSc.CheckedChanged
     End Sub
 
-    Private Sub rdbPrSc_Click(sender As Object, e As EventArgs) Handles rdbPrSc.Click
+    Private Sub rdbPrSc_Click(sender As Object, e As EventArgs) Handles rdbPrSc.Click, rdbPrSp.Click
         tbxProcessing.Text = ""
         theProcessStep = "0"
         saveProj()

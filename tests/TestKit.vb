@@ -37,11 +37,41 @@ Module TestKit
         Return theCondition()
     End Function
 
+    ''' <summary>The file the next file dialog the program opens is answered with.</summary>
+    Public FileToOpen As String = ""
+
+    Private Sub AnswerFileDialog(ByVal theForm As Control, ByVal theFile As String)
+        For Each theBox As ComboBox In AllControls(theForm).OfType(Of ComboBox)()
+            If theBox.DropDownStyle = ComboBoxStyle.DropDown AndAlso theBox.GetType() Is GetType(ComboBox) Then theBox.Text = theFile
+        Next
+        CType(theForm, Form).AcceptButton.PerformClick()
+    End Sub
+
+    Public Function AllControls(ByVal theParent As Control) As List(Of Control)
+        Dim theList As New List(Of Control)
+        For Each theChild As Control In theParent.Controls
+            theList.Add(theChild)
+            theList.AddRange(AllControls(theChild))
+        Next
+        Return theList
+    End Function
+
+    ''' <summary>Raises a protected event method of a control, as the user's mouse or keys would.</summary>
+    Public Sub Raise(ByVal theControl As Control, ByVal theMethod As String, Optional ByVal theArgs As EventArgs = Nothing)
+        CallPrivate(theControl, theMethod, If(theArgs, EventArgs.Empty))
+    End Sub
+
     Private Sub AnswerMessageBoxes()
         Do
             Threading.Thread.Sleep(100)
             Try
                 For Each theForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                    If theForm.GetType().Name = "DialogForm" AndAlso theForm.Visible AndAlso FileToOpen <> "" Then
+                        Dim theFile As String = FileToOpen
+                        FileToOpen = ""
+                        theForm.BeginInvoke(New Action(Sub() AnswerFileDialog(theForm, theFile)))
+                        Threading.Thread.Sleep(300)
+                    End If
                     If theForm.GetType().Name = "MessageBoxForm" AndAlso theForm.Visible Then
                         Dim theText As FieldInfo = theForm.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
                         SyncLock Messages

@@ -5,6 +5,13 @@ Partial Module Tests
 
     Sub AddTests()
         Test("start: the program's own start shows its main window", AddressOf StartOpensMainWindow)
+        Test("main window: Load and Shown are joined", AddressOf StartUpJoinsHandlers)
+        Test("projects: an audio file's project is made, saved and reopened", AddressOf AudioProjectIsCreatedAndReopened)
+        Test("projects: a script's project is made, saved and reopened", AddressOf ScriptProjectIsCreatedAndReopened)
+        Test("projects: a subtitle file's project is made, saved and reopened", AddressOf SubtitleProjectIsCreatedAndReopened)
+        Test("title template: a .psd sets width and height", AddressOf PsdTemplateSetsSize)
+        Test("language: every window switches and the choice is kept", AddressOf LanguageSwitchesEveryWindowAndIsKept)
+        Test("windows: tutorial and feedback open, the tutorial hides", AddressOf TutorialAndFeedbackOpen)
     End Sub
 
 End Module
