@@ -22,18 +22,18 @@ if [ -z "$DISPLAY" ]; then
     sleep 2
 fi
 case "$1" in
-test)
-    dotnet build tests -nologo -v q
-    cd tests/bin/Debug/net48
-    mono SelviRo.Tests.exe "${@:2}"
-    ;;
-start)
-    dotnet build src -nologo -v q
-    cd src/bin/Debug/net48
-    mono SelviRo.exe
-    ;;
-*)
-    echo "usage: bash run.sh test|start" >&2
-    exit 2
-    ;;
+test) project=tests; exe=SelviRo.Tests.exe ;;
+start) project=src; exe=SelviRo.exe ;;
+*) echo "usage: bash run.sh test|start" >&2; exit 2 ;;
 esac
+dotnet build "$project" -nologo -v q
+dotnet build stubs/VendorServer -nologo -v q
+out=$here/$project/bin/Debug/net48
+# The vendor's server stand-in, run with dotnet beside the program; it logs what it receives in
+# vendor-requests.log and reads a newer version, when there is one, from vendor-newest.txt.
+dotnet stubs/VendorServer/bin/Debug/net10.0/VendorServer.dll --port 18642 \
+    --accounts stubs/VendorServer/accounts.txt --log "$out/vendor-requests.log" \
+    --newest "$out/vendor-newest.txt" >/dev/null & pids+=($!)
+for i in $(seq 50); do (echo >/dev/tcp/127.0.0.1/18642) 2>/dev/null && break; sleep 0.2; done
+cd "$out"
+mono "$exe" "${@:2}"

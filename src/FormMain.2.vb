@@ -7,7 +7,7 @@ Imports System.Security.Cryptography
 Partial Public Class FormMain
     Inherits System.Windows.Forms.Form
 
-    Public theRootURL As String = "https://www.vendor-site.example/"
+    Public theRootURL As String = My.Settings.theRootURL
     ' Routes under theRootURL that PiceToText2 uploads a piece to, asks for its words and has it
     ' deleted by.
     Public theIATRemoteURL As String = "IATRemote"

@@ -20,6 +20,7 @@ Public Class frmAcount
             FormMain.theUserNickName = ""
             FormMain.lblVIP.Text = ""
             FormMain.lblHi.Text = ""
+            FormMain.saveCount()
         Catch ex As Exception
 
         End Try

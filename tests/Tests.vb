@@ -12,6 +12,10 @@ Partial Module Tests
         Test("title template: a .psd sets width and height", AddressOf PsdTemplateSetsSize)
         Test("language: every window switches and the choice is kept", AddressOf LanguageSwitchesEveryWindowAndIsKept)
         Test("windows: tutorial and feedback open, the tutorial hides", AddressOf TutorialAndFeedbackOpen)
+        Test("account: log in, wrong password, empty fields, remember, log out", AddressOf LogInAndOut)
+        Test("account: auto-login at the next start, then Cancel", AddressOf AutoLoginAndCancel)
+        Test("update: a newer version on the server shows the update window", AddressOf UpdateCheckShowsNewerVersion)
+        Test("server: the run report and the log-out request arrive", AddressOf ReportAndLogOutReachTheServer)
     End Sub
 
 End Module
