@@ -77,6 +77,7 @@ Partial Public Class FormMain
                     If LCase(Strings.Right(file, 4)) = ".srt" Or LCase(Strings.Right(file, 4)) = ".soc" Then
                         sender.text = ""
                         sender.text = file
+                        Open_CreateSrtProj(file)
                         '-----重置标题集 UI
                         If Strings.Right(file, 5) = ".soct" Then
                             rdbPrSc.Checked = True

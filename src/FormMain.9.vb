@@ -31,7 +31,7 @@ Partial Public Class FormMain
 
 
 			Dim keyStr() As String = {"《", "》", "【", "】", "(", ")", "'", """"}
-			Dim keyStr2() As String = {"（", "）", "、", "，", "‘", "’", "，", "", "", Chr(-24144), Chr(-24143)}
+			Dim keyStr2() As String = {"（", "）", "、", "，", "‘", "’", "，", "", "", ChrW(&H201C), ChrW(&H201D)}
 			Dim aryChr As New ArrayList
 			aryChr.Add("《")
 			aryChr.Add("》")
@@ -50,8 +50,8 @@ Partial Public Class FormMain
 			aryChr.Add("，")
 			aryChr.Add("")
 			aryChr.Add("")
-			aryChr.Add(Chr(-24144))
-			aryChr.Add(Chr(-24143))
+			aryChr.Add(ChrW(&H201C))
+			aryChr.Add(ChrW(&H201D))
 
 
 			'拆分保存标题
@@ -141,8 +141,8 @@ Partial Public Class FormMain
 					For x As Integer = 0 To keyStr.Length - 1
 						arySt0(intI) = Trim(Replace(arySt0(intI), keyStr(x), Chr(9)))
 					Next
-					arySt0(intI) = Replace(arySt0(intI), Chr(-24144), Chr(9))
-					arySt0(intI) = Replace(arySt0(intI), Chr(-24143), Chr(9))
+					arySt0(intI) = Replace(arySt0(intI), ChrW(&H201C), Chr(9))
+					arySt0(intI) = Replace(arySt0(intI), ChrW(&H201D), Chr(9))
 
 					For x As Integer = 0 To keyStr2.Length - 1
 						arySt0(intI) = Trim(Replace(arySt0(intI), keyStr2(x), Chr(9)))
@@ -201,7 +201,7 @@ Partial Public Class FormMain
 					Dim theTempletex As String = Replace(theTemplete, """Column"": """ & theTemp_Column & """", """Column"": """ & arySt0(intI).ToString & """", 1, -1, CompareMethod.Binary)
 					' tit_start becomes a bare number equal to the title length plus one, e.g. a
 					' 6-character title gives 7.
-					theTempletex = Replace(theTempletex, """tit_start"": """ & theTemp_tit & """,", """" & Chr(34) & "Tit_start" & Chr(34) & ": " & (Len(arySt0(intI)) + 1).ToString & ",", 1, -1, CompareMethod.Binary)
+					theTempletex = Replace(theTempletex, """tit_start"": """ & theTemp_tit & """,", """" & "Tit_start" & Chr(34) & ": " & (Len(arySt0(intI)) + 1).ToString & ",", 1, -1, CompareMethod.Binary)
 
 					Dim theTitleJson As String = tbxTitleFolder.Text & "\" & intI & ".json"
 					Dim sw As StreamWriter = New StreamWriter(theTitleJson, False, System.Text.Encoding.Unicode)

@@ -1,12 +1,14 @@
 Module Publics
 
     ''' <summary>
-    ''' The file name at the end of a full path: the text after its last "\" or "/". Callers pass
-    ''' the separator or the extension they expect; under Mono a path may hold either separator, so
-    ''' both are always taken and the second argument changes nothing.
+    ''' The name at the end of a full path: the text after its last "\" or "/", a separator at the
+    ''' very end left aside ("C:\a\TitleFolder\" gives "TitleFolder"). Callers pass the separator
+    ''' or the extension they expect; under Mono a path may hold either separator, so both are
+    ''' always taken and the second argument changes nothing.
     ''' </summary>
     Public Function getFileName_From_TotalPath(ByVal theTotalPath As String, Optional ByVal theSeparator As String = "\") As String
-        Return Mid(theTotalPath, InStrRev(Replace(theTotalPath, "/", "\"), "\") + 1)
+        Dim thePath As String = theTotalPath.TrimEnd("\"c, "/"c)
+        Return Mid(thePath, InStrRev(Replace(thePath, "/", "\"), "\") + 1)
     End Function
 
     ''' <summary>

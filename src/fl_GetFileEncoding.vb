@@ -110,22 +110,18 @@ Module fl_GetFileEncoding
     End Function
 
     ''' <summary>
-    ''' The charset name of a text file for Encoding.GetEncoding: "UTF-8-with-BOM", "utf-16" or
-    ''' "utf-16BE" from its byte order mark, else "UTF-8" when its bytes are valid UTF-8, else
-    ''' "GB2312" (read as GBK). "" when the file cannot be read.
+    ''' The charset name of a text file for Encoding.GetEncoding: "utf-8", "utf-16" or "utf-16BE"
+    ''' from its byte order mark, else "utf-8" when its bytes are valid UTF-8, else "GB2312" (read
+    ''' as GBK). "" when the file cannot be read.
     ''' </summary>
     Public Function RunRecognizer(ByVal theFileName As String) As String
         Try
-            Dim theEncoding As Encoding = GetFileEncoding(theFileName)
-            If theEncoding Is Encoding.UTF8 Then Return "UTF-8-with-BOM"
-            If theEncoding IsNot Encoding.Default Then Return theEncoding.WebName
-            Try
-                Dim theStrictUTF8 As New UTF8Encoding(False, True)
-                theStrictUTF8.GetString(File.ReadAllBytes(theFileName))
-                Return "UTF-8"
-            Catch ex As DecoderFallbackException
-                Return "GB2312"
-            End Try
+            Using theReader As New StreamReader(theFileName, New UTF8Encoding(False, True), True)
+                theReader.ReadToEnd()
+                Return theReader.CurrentEncoding.WebName
+            End Using
+        Catch ex As DecoderFallbackException
+            Return "GB2312"
         Catch ex As Exception
             Return ""
         End Try

@@ -16,6 +16,12 @@ Partial Module Tests
         Test("account: auto-login at the next start, then Cancel", AddressOf AutoLoginAndCancel)
         Test("update: a newer version on the server shows the update window", AddressOf UpdateCheckShowsNewerVersion)
         Test("server: the run report and the log-out request arrive", AddressOf ReportAndLogOutReachTheServer)
+        Test("hand: a script becomes one title and timing file a line", AddressOf HandScriptBecomesTitles)
+        Test("hand: split by space and by punctuation", AddressOf HandSplitOptions)
+        Test("hand: the insert options", AddressOf HandInsertOptions)
+        Test("hand: UTF-8 with BOM, UTF-16 and GB2312 scripts", AddressOf HandScriptCharsets)
+        Test("hand and srt: a missing script or subtitle file gets the program's message", AddressOf MissingScriptOrSubtitleGetsMessage)
+        Test("srt: a dropped subtitle file becomes timing files", AddressOf SrtCaptionsBecomeTimingFiles)
     End Sub
 
 End Module
