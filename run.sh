@@ -6,7 +6,8 @@ set -e
 cd "$(dirname "$0")"
 here=$(pwd)
 SUDO=; [ "$(id -u)" = 0 ] || SUDO=sudo
-need="mono-devel libmono-system-windows-forms4.0-cil libmono-i18n4.0-all xvfb xauth x11-utils ffmpeg xdg-utils"
+need="mono-devel libmono-system-windows-forms4.0-cil libmono-i18n4.0-all xvfb xauth x11-utils ffmpeg xdg-utils
+      pocketsphinx pocketsphinx-en-us espeak-ng"
 if ! dpkg -s $need >/dev/null 2>&1; then
     $SUDO apt-get update -q
     DEBIAN_FRONTEND=noninteractive $SUDO apt-get install -y -q $need
@@ -28,6 +29,7 @@ start) project=src; exe=SelviRo.exe ;;
 esac
 dotnet build "$project" -nologo -v q
 dotnet build stubs/VendorServer -nologo -v q
+dotnet build stubs/CmdExe -nologo -v q
 out=$here/$project/bin/Debug/net48
 # The vendor's server stand-in, run with dotnet beside the program; it logs what it receives in
 # vendor-requests.log and reads a newer version, when there is one, from vendor-newest.txt.
@@ -35,5 +37,8 @@ dotnet stubs/VendorServer/bin/Debug/net10.0/VendorServer.dll --port 18642 \
     --accounts stubs/VendorServer/accounts.txt --log "$out/vendor-requests.log" \
     --newest "$out/vendor-newest.txt" >/dev/null & pids+=($!)
 for i in $(seq 50); do (echo >/dev/tcp/127.0.0.1/18642) 2>/dev/null && break; sleep 0.2; done
+# ffmpeg stands where the program looks for it, and the cmd.exe stand-in is on its PATH.
+ln -sf "$(command -v ffmpeg)" "$out/broken.mp4"
+export PATH="$here/stubs/bin:$PATH"
 cd "$out"
 mono "$exe" "${@:2}"

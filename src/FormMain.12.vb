@@ -140,6 +140,9 @@ Partial Public Class FormMain
         Directory.CreateDirectory(theProjFolder + "titles")
         Directory.CreateDirectory(theProjFolder + "srtFiles")
         Directory.CreateDirectory(theProjFolder + "picts")
+        Directory.CreateDirectory(theProjFolder + "step1")
+        Directory.CreateDirectory(theProjFolder + "step2")
+        Directory.CreateDirectory(theProjFolder + "mp3")
         File.CreateText(theProjFolder + "paras\" + theFileName + ".paras.txt").Dispose()
         File.CreateText(theProjFolder + theFileName + ".popproj").Dispose()
         tbxTextTras.Text = theProjFolder + "paras\" + theFileName + ".paras.txt"

@@ -332,7 +332,7 @@ Partial Public Class FormMain
     Private Function GetAudioDurationByFfmpegEXEinCMD(theFfmpegPath As String, theFileName As String) As Single
         ' Reads the "Duration:" field that ffmpeg prints for "-i". The text that ends the field
         ' differs by file extension.
-        Dim theStr As String = executeCMD_getINFO("""" & theFfmpegPath & """", " -i """ & theFileName & """")
+        Dim theStr As String = executeCMD_getINFO(Application.StartupPath, """" & theFfmpegPath & """ -i """ & theFileName & """")
         Dim thePattern0 As New System.Text.RegularExpressions.Regex("\.[mM][pP]3")
         Dim thePattern1 As New System.Text.RegularExpressions.Regex("\.[wW][aA][vV]")
         Dim thePattern2 As New System.Text.RegularExpressions.Regex("\.[fF][lL][aA][cC]")
@@ -393,16 +393,16 @@ Partial Public Class FormMain
         End If
 
         Dim theStr As String = ""
-        ' The extension is lower-cased first, so only ".mp3" reaches the first branch. Every other
-        ' extension returns False without running ffmpeg.
+        ' The extension is lower-cased first, so ".mp3" and ".wav" reach the first branch. Every
+        ' other extension returns False without running ffmpeg.
         Select Case LCase(Strings.Right(theAudioFile, 4))
-            Case ".mp3", ".MP3"
+            Case ".mp3", ".wav"
                 If thePCM Then
                     ' Raw output: signed 16-bit little-endian PCM, 8000 Hz, one channel, with no
                     ' container header.
-                    theStr = executeCMD_getINFO("""" & theFfmpegPath & """", " -i """ & theAudioFile & """ -f s16le -acodec pcm_s16le -ar 8000 -ac 1 -ss " & HH1 & " -t " & HH2 & " """ & thePiceName & """")
+                    theStr = executeCMD_getINFO(Application.StartupPath, """" & theFfmpegPath & """ -i """ & theAudioFile & """ -f s16le -acodec pcm_s16le -ar 8000 -ac 1 -ss " & HH1 & " -t " & HH2 & " """ & thePiceName & """")
                 Else
-                    theStr = executeCMD_getINFO("""" & theFfmpegPath & """", " -i """ & theAudioFile & """ -acodec copy -ss " & HH1 & " -t " & HH2 & " """ & thePiceName & """")
+                    theStr = executeCMD_getINFO(Application.StartupPath, """" & theFfmpegPath & """ -i """ & theAudioFile & """ -acodec copy -ss " & HH1 & " -t " & HH2 & " """ & thePiceName & """")
                 End If
                 ' True only means the command was issued. The ffmpeg output in theStr is not
                 ' checked.

@@ -13,8 +13,9 @@ Partial Public Class FormMain
     Public theIATRemoteURL As String = "IATRemote"
     Public theReceiveCompleteRemoteURL As String = "ReceiveComplete"
     Public theDel_RemoteFileURL As String = "Del_RemoteFile"
-    ' The folder under the project folder that holds the pieces and their words.
-    Dim theWavDir As String = "\Wav\"
+    ' The project folder's piece folder, where the split writes the pieces and PiceToText2 their
+    ' words.
+    Dim theWavDir As String = ".proj\step1\"
     ' The converter beside the exe, as in SplitAudioToPice2.
     Dim yyyyUCompoentPath As String = "\broken.mp4"
     ' Hidden strings of the message boxes; their text cannot be had, so they are declared empty.
@@ -288,19 +289,19 @@ Partial Public Class FormMain
 
                 If goOnActionTrack = False Then
 
-                    SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot + theAdj * 2, theAdj, tbxWav.Text & "\step2\" & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
+                    SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot + theAdj * 2, theAdj, tbxWav.Text & ".proj\step2\" & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
                     splitMaxPiceLongInSec *= 0.3333333333333333
                     ' The value returned from the probe clip is added to the base length, so each
                     ' cut lands up to theBreak later than 36.67.
-                    Dim theBreak As Single = getMaxSplitTime(tbxWav.Text & "\step2\" & CStr(thePiceNum) & ".wav", Application.StartupPath & "\broken.mp4", tbxWav.Text & "\step2\")
+                    Dim theBreak As Single = getMaxSplitTime(tbxWav.Text & ".proj\step2\" & CStr(thePiceNum) & ".wav", Application.StartupPath & "\broken.mp4", tbxWav.Text & ".proj\step2\")
                     Dim resulte As Boolean = False
                     ' Retries until the probe clip is deleted or is already gone. Exceptions from
                     ' a locked file are swallowed and the delete is simply tried again.
                     While resulte = False
-                        If IO.File.Exists(tbxWav.Text & "\step2\" & CStr(thePiceNum) & ".wav") Then
+                        If IO.File.Exists(tbxWav.Text & ".proj\step2\" & CStr(thePiceNum) & ".wav") Then
 
                             Try
-                                IO.File.Delete(tbxWav.Text & "\step2\" & CStr(thePiceNum) & ".wav")
+                                IO.File.Delete(tbxWav.Text & ".proj\step2\" & CStr(thePiceNum) & ".wav")
                                 resulte = True
 
                             Catch ex As Exception
@@ -312,10 +313,10 @@ Partial Public Class FormMain
 
                     ' The .txt and .wav for a piece use the same start and length and differ only
                     ' in the last argument.
-                    SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, theAdj * 2 + theBreak, Trim(tbxWav.Text) & "\step1\" & CStr(thePiceNum) & ".txt", goOnActionTrack, True)
-                    SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, theAdj * 2 + theBreak, Trim(tbxWav.Text) & "\step1\" & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
-                    ' The .time file holds only the piece's start offset, written as text.
-                    Dim writerR As New StreamWriter(tbxWav.Text & "\step1\" & CStr(thePiceNum) & ".time")
+                    SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, theAdj * 2 + theBreak, Trim(tbxWav.Text) & ".proj\step1\" & CStr(thePiceNum) & ".txt", goOnActionTrack, True)
+                    SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, theAdj * 2 + theBreak, Trim(tbxWav.Text) & ".proj\step1\" & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
+                    ' The .theUsedTime file holds only the piece's start offset, written as text.
+                    Dim writerR As New StreamWriter(tbxWav.Text & ".proj\step1\" & CStr(thePiceNum) & ".theUsedTime")
                     writerR.Write(theStartDot)
                     writerR.Close()
 
@@ -332,9 +333,9 @@ Partial Public Class FormMain
                     Try
                         ' Errors on the final piece are swallowed, so the end marker and the
                         ' success path below still run.
-                        SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & "\step1\" & CStr(thePiceNum) & ".txt", goOnActionTrack, True)
-                        SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & "\step1\" & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
-                        Dim writerR As New StreamWriter(tbxWav.Text & "\step1\" & CStr(thePiceNum) & ".time")
+                        SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & ".proj\step1\" & CStr(thePiceNum) & ".txt", goOnActionTrack, True)
+                        SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & ".proj\step1\" & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
+                        Dim writerR As New StreamWriter(tbxWav.Text & ".proj\step1\" & CStr(thePiceNum) & ".theUsedTime")
                         writerR.Write(theStartDot)
                         writerR.Close()
                     Catch ex As Exception
@@ -358,7 +359,7 @@ Partial Public Class FormMain
             End While
             ' The pice.over marker is written only after every piece. State 2 then ends the loop
             ' in ShowSplit.
-            IO.File.Create(tbxWav.Text & "\step2\" & "pice.over")
+            IO.File.Create(tbxWav.Text & ".proj\step2\" & "pice.over")
             theTd_SplitAudioToPice_State = 2
             Waiting(5)
             pgbProcessing.Value = 100

@@ -34,9 +34,9 @@ Partial Public Class FormMain
                 End While
             End If
         Next
-        ' The count of .txt_1 files sets the number of pieces: the loop bound, thePiceNum and the
-        ' progress divisor.
-        strA = Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "Wav?.txt_1")
+        ' The count of the pieces the split wrote sets the loop bound, thePiceNum and the progress
+        ' divisor.
+        strA = Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "*.wav")
         theIndex = 0
         If cbxUILanguage.Checked = True Then
             tbxProcessing.Text = "各分片行业匹配和提交云服务器..."
@@ -402,13 +402,10 @@ Partial Public Class FormMain
 
         Next k
 
-        '删除所有wav_1.txt和.theUsedTime文件......................................................
+        '删除所有分片wav和.theUsedTime文件；.txt_1留给后面的步骤......................................
         For k As Integer = 0 To strA.Length - 1
 
             Dim theFile As String = Trim(tbxWav.Text) & theWavDir & k & ".wav"
-            File.Delete(theFile)
-
-            theFile = Trim(tbxWav.Text) & theWavDir & k & ".txt_1"
             File.Delete(theFile)
 
             theFile = Trim(tbxWav.Text) & theWavDir & k & ".theUsedTime"
@@ -433,14 +430,14 @@ Partial Public Class FormMain
 
 
     ''' <summary>
-    ''' Joins the words of pieces 0 to n-1 in order into one .txt named after the folder, where n is
-    ''' the count of Wav?.wav files. Returns False on any exception.
+    ''' Joins the words of pieces 0 to n-1 in order into one .txt named after the audio, where n is
+    ''' the count of .txt_1 files. Returns False on any exception.
     ''' </summary>
     Public Function TotalText() As Boolean
         Try
             Dim tempLine As String
-            Dim thesw As StreamWriter = New StreamWriter(Trim(tbxWav.Text) & "\Wav\" & getFileName_From_TotalPath(Trim(tbxWav.Text)) & ".txt")
-            Dim strFiles As String() = Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "Wav?.wav")
+            Dim thesw As StreamWriter = New StreamWriter(Trim(tbxWav.Text) & theWavDir & getFileName_From_TotalPath(Trim(tbxWav.Text)) & ".txt")
+            Dim strFiles As String() = Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "*.txt_1")
             Dim tI As Integer
             For tI = 0 To strFiles.Length - 1
 
@@ -467,7 +464,7 @@ Partial Public Class FormMain
             thesw.Close()
 
             ' Opens Explorer with the joined file selected.
-            Shell("Explorer.exe /select," & """" & Trim(tbxWav.Text) & "\Wav\" & getFileName_From_TotalPath(Trim(tbxWav.Text)) & ".txt" & """", AppWinStyle.NormalFocus)
+            Shell("Explorer.exe /select," & """" & Trim(tbxWav.Text) & theWavDir & getFileName_From_TotalPath(Trim(tbxWav.Text)) & ".txt" & """", AppWinStyle.NormalFocus)
 
             TotalText = True
         Catch ex As Exception
@@ -476,6 +473,44 @@ Partial Public Class FormMain
 
     End Function
 
+
+    ''' <summary>
+    ''' Shows the recognised words of the open project in frmWordShow, one box a word, to find and
+    ''' replace. theTimes1, theWords and theTimes2 take each word's start, text and end from the
+    ''' pieces' .txt_1 records, in piece order; an edit in a box goes back to theWords, which
+    ''' frmWordShow saves to New1.srt.
+    ''' </summary>
+    Private Sub btnErrWordCheck_Click(sender As Object, e As EventArgs) Handles btnErrWordCheck.Click
+        Try
+            Dim theLines As New List(Of String)
+            For i As Integer = 0 To Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "*.txt_1").Length - 1
+                theLines.AddRange(File.ReadAllLines(Trim(tbxWav.Text) & theWavDir & i & ".txt_1"))
+            Next
+            Dim theCount As Integer = theLines.Count \ 3
+            ReDim theTimes1(theCount - 1), theWords(theCount - 1), theTimes2(theCount - 1)
+            frmWordShow.pnlWord.Controls.Clear()
+            For i As Integer = 0 To theCount - 1
+                theTimes1(i) = theLines(i * 3)
+                ' Drops the "w" prefix of the word line.
+                theWords(i) = Mid(theLines(i * 3 + 1), 2)
+                theTimes2(i) = theLines(i * 3 + 2)
+                Dim theBox As New TextBox
+                theBox.Text = theWords(i)
+                theBox.Tag = i
+                theBox.Width = 100
+                theBox.Location = New Point((i Mod 9) * 105, (i \ 9) * 25)
+                AddHandler theBox.TextChanged, Sub(box As Object, args As EventArgs) theWords(box.Tag) = box.Text
+                frmWordShow.pnlWord.Controls.Add(theBox)
+            Next
+            frmWordShow.Show()
+        Catch ex As Exception
+            If cbxUILanguage.Checked = True Then
+                MsgBox("没有找到识别完成的字幕文件。", , "提示")
+            Else
+                MsgBox("Didn't find the video text files.", , "提示")
+            End If
+        End Try
+    End Sub
 
     Public Function showConnect()
 

@@ -24,9 +24,9 @@ Partial Public Class FormMain
             Dim theSens() As struWord
             Dim theWords() As struWord
 
-            ' Every *.Txt file in the folder is input. Each record is three lines (start time,
+            ' Every .txt_1 file of the pieces is input. Each record is three lines (start time,
             ' text, end time), and all files are read as one continuous character stream.
-            Dim fileNames() As String = Directory.GetFiles(Trim(tbxWav.Text) & "\", "*.Txt")
+            Dim fileNames() As String = Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "*.txt_1")
             Dim sr As StreamReader
             Dim i As Integer = 0
             Dim iChr As Integer = 0
@@ -375,10 +375,10 @@ Partial Public Class FormMain
                 End If
             Next
 
-            ' The input files are deleted before Output.Txt is written, so the new file is not
-            ' removed. Output.Txt also matches the input pattern, so a later run will read it.
+            ' The input files are deleted before 0.txt_1 is written, so the new file is not
+            ' removed. 0.txt_1 is then the only piece record, which TextToTitle2 reads.
             ' Deletion is retried until it succeeds.
-            fileNames = Directory.GetFiles(Trim(tbxWav.Text) & "\", "*.Txt")
+            fileNames = Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "*.txt_1")
             For iFile = 0 To fileNames.Length - 1
                 If File.Exists(fileNames(iFile)) Then
                     Dim Done As Boolean = False
@@ -392,7 +392,7 @@ Partial Public Class FormMain
                 End If
             Next
 
-            Dim sw As StreamWriter = New StreamWriter(Trim(tbxWav.Text) & "\Output.Txt")
+            Dim sw As StreamWriter = New StreamWriter(Trim(tbxWav.Text) & theWavDir & "0.txt_1")
             For iSen = 0 To theSens.Length - 1
                 theSens(iSen).word = ""
                 For iWord = 0 To theWords.Length - 1

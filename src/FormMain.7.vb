@@ -16,7 +16,7 @@ Partial Public Class FormMain
             pgbProcessing.Value = 1
             pgbProcessing_Value_Float = pgbProcessing.Value
 
-            Dim filesArr() As String = Directory.GetFiles(Trim(tbxWav.Text) & "\", "*.del")
+            Dim filesArr() As String = Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "*.txt_1")
             Dim FilesNumber1 As Integer = filesArr.Length '文件个数
 
             If FilesNumber1 = 0 Then
@@ -43,9 +43,9 @@ Partial Public Class FormMain
                     pgbProcessing_Value_Float = pgbProcessing.Value
                 End If
 
-                ' Files are opened by number, so the .del files must be named 0.del up to one less
-                ' than their count; the count from GetFiles only sets how many are read.
-                Dim everyCcTextFileStreamReader As New StreamReader(Trim(tbxWav.Text) & "\" & n & ".del")
+                ' Files are opened by number, so the .txt_1 files must be named 0.txt_1 up to one
+                ' less than their count; the count from GetFiles only sets how many are read.
+                Dim everyCcTextFileStreamReader As New StreamReader(Trim(tbxWav.Text) & theWavDir & n & ".txt_1")
                 Dim longArrayTextList As New ArrayList
                 Dim longArrayTextLong As Integer = 0
                 While everyCcTextFileStreamReader.EndOfStream = False

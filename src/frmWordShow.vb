@@ -31,7 +31,7 @@ Public Class frmWordShow
                         ' Each entry is written as three lines: theTimes1, the word with the "ぉ"
                         ' prefix, then theTimes2. Both time arrays must be at least as long as
                         ' theWords.
-                        Dim ObjWriter = New StreamWriter(Trim(FormMain.tbxWav.Text) & "\New1.srt")
+                        Dim ObjWriter = New StreamWriter(Trim(FormMain.tbxWav.Text) & ".proj\New1.srt")
                         For A = 0 To FormMain.theWords.Length - 1
                             ObjWriter.WriteLine(FormMain.theTimes1(A))
                             ObjWriter.WriteLine("ぉ" + FormMain.theWords(A))
@@ -49,7 +49,7 @@ Public Class frmWordShow
                     End Try
                 Loop
 
-                Dim allFiles As String() = Directory.GetFiles(Trim(FormMain.tbxWav.Text) & "\mp3", "*.mp3")
+                Dim allFiles As String() = Directory.GetFiles(Trim(FormMain.tbxWav.Text) & ".proj\mp3", "*.mp3")
                 ' Starts at 1, so the first file in the array is kept. Directory.GetFiles does not
                 ' promise any order.
                 For i As Integer = 1 To allFiles.Length - 1

@@ -22,6 +22,10 @@ Partial Module Tests
         Test("hand: UTF-8 with BOM, UTF-16 and GB2312 scripts", AddressOf HandScriptCharsets)
         Test("hand and srt: a missing script or subtitle file gets the program's message", AddressOf MissingScriptOrSubtitleGetsMessage)
         Test("srt: a dropped subtitle file becomes timing files", AddressOf SrtCaptionsBecomeTimingFiles)
+        Test("auto: a .wav and an .mp3 become pieces, recognised words, timings and the joined text", AddressOf AutoAudioBecomesWordsAndTitles)
+        Test("mix: the words are aligned with a close script, a far one is warned of", AddressOf MixAlignsWordsWithScript)
+        Test("gate: two minutes of audio are refused", AddressOf LongAudioIsRefused)
+        Test("word check: find, find all, replace, replace all and save", AddressOf WordCheckFindsReplacesAndSaves)
     End Sub
 
 End Module

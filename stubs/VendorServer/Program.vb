@@ -157,13 +157,16 @@ Module Program
     End Function
 
     ''' <summary>
-    ''' Recognises a piece with pocketsphinx (16 kHz mono) and keeps its words as
-    ''' {w:[{"w":"word"}],bg:start,end} records, times in hundredths of a second from the piece's
-    ''' start. The program takes any answer holding an 8 as not ready yet, so each time is moved
-    ''' to the nearest count without that digit.
+    ''' Recognises a piece with pocketsphinx (16 kHz mono) and keeps its words two a record, as
+    ''' {w:[{"w":"word"},{"w":"word"}],bg:start,end}, times in hundredths of a second from the
+    ''' piece's start: the program reads a record's words and its end time, which must follow
+    ''' within 50 characters. It takes any answer holding an 8 as not ready yet, so each time is
+    ''' moved to the nearest count without that digit.
     ''' </summary>
     Sub Recognise(ByVal theUser As String, ByVal thePiece As String)
         Dim theResult As New StringBuilder()
+        Dim theRecord As New List(Of String)
+        Dim theRecordStart, theRecordEnd As Double
         Try
             Dim the16k As String = thePiece & ".16k.wav"
             Run("ffmpeg", "-y -loglevel error -i """ & thePiece & """ -ar 16000 -ac 1 """ & the16k & """")
@@ -174,8 +177,15 @@ Module Program
                 Dim theStart As Double, theEnd As Double
                 If Not Double.TryParse(theParts(1), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, theStart) OrElse
                     Not Double.TryParse(theParts(2), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, theEnd) Then Continue For
-                theResult.Append("{w:[{""w"":""" & theWord & """}],bg:" & WithoutEight(theStart) & "," & WithoutEight(theEnd) & "}")
+                If theRecord.Count = 0 Then theRecordStart = theStart
+                theRecord.Add("{""w"":""" & theWord & """}")
+                If theRecord.Count = 2 Then
+                    theResult.Append("{w:[" & String.Join(",", theRecord) & "],bg:" & WithoutEight(theRecordStart) & "," & WithoutEight(theEnd) & "}")
+                    theRecord.Clear()
+                End If
+                theRecordEnd = theEnd
             Next
+            If theRecord.Count > 0 Then theResult.Append("{w:[" & theRecord(0) & "],bg:" & WithoutEight(theRecordStart) & "," & WithoutEight(theRecordEnd) & "}")
             File.Delete(the16k)
         Catch ex As Exception
         End Try

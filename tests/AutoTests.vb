@@ -1,0 +1,125 @@
+Partial Module Tests
+
+    Const theSpeech As String = "Good morning. Today we talk about the weather. It is sunny and warm outside."
+
+    ''' <summary>Spoken English audio made with espeak-ng, as .wav or, through ffmpeg, as .mp3.</summary>
+    Function Speak(ByVal theText As String, ByVal theFile As String) As String
+        Dim theWav As String = Path.ChangeExtension(theFile, ".wav")
+        Process.Start("espeak-ng", "-s 130 -w """ & theWav & """ """ & theText & """").WaitForExit()
+        If theFile.EndsWith(".mp3") Then Process.Start("ffmpeg", "-y -loglevel error -i """ & theWav & """ """ & theFile & """").WaitForExit()
+        Return theFile
+    End Function
+
+    ''' <summary>Drops the audio on its box, sets the options and runs btnTotalAI; gives the project folder.</summary>
+    Function RunAuto(ByVal theForm As FormMain, ByVal theAudio As String, Optional ByVal theScript As String = Nothing) As String
+        Drop(theForm.tbxWav, theAudio)
+        Type(theForm.tbxTitleExLong, "0.2")
+        FileToOpen = Path.Combine(Path.GetDirectoryName(theAudio), "cover.psd")
+        File.WriteAllText(FileToOpen, "<titlebgcrop w=""800"" h=""600""/>")
+        theForm.btnTempleteTitleFile.PerformClick()
+        If theScript IsNot Nothing Then
+            FileToOpen = theScript
+            theForm.btnText2.PerformClick()
+        End If
+        theForm.btnTotalAI.PerformClick()
+        Return theAudio & ".proj/"
+    End Function
+
+    Function AudioSeconds(ByVal theAudio As String) As Double
+        Dim theInfo As New ProcessStartInfo("ffmpeg", "-i """ & theAudio & """") With {.UseShellExecute = False, .RedirectStandardError = True}
+        Using theFfmpeg As Process = Process.Start(theInfo)
+            Dim theTime As String = Between(theFfmpeg.StandardError.ReadToEnd(), "Duration: ", ",")
+            Return TimeSpan.Parse(theTime, Globalization.CultureInfo.InvariantCulture).TotalSeconds
+        End Using
+    End Function
+
+    Function Records(ByVal theFile As String) As String()
+        Return File.ReadAllLines(theFile)
+    End Function
+
+    Sub AutoAudioBecomesWordsAndTitles()
+        For Each theKind As String In {".wav", ".mp3"}
+            Dim theForm As FormMain = ShowMainWindow()
+            Dim theAudio As String = Speak(theSpeech, Path.Combine(NewFolder(), "talk" & theKind))
+            Dim theProj As String = RunAuto(theForm, theAudio)
+            Check(File.Exists(theProj & "step1/0.txt") AndAlso New FileInfo(theProj & "step1/0.txt").Length > 0, theKind & ": no piece")
+            Check(VendorLog().Contains("POST IATRemote theUserMail=&useType=使用时间免费版&clientCode=&Request_Remark=QueryFenmeNiaWavTxt_OnLine&wav=0.wav"), theKind & ": the piece was not uploaded")
+            Dim theWords As String() = Records(theProj & "step1/0.txt_1")
+            Check(theWords.Length >= 9 AndAlso theWords.Length Mod 3 = 0, theKind & ": no words: " & String.Join(" ", theWords))
+            Dim theLength As Double = AudioSeconds(theAudio)
+            Dim theTimings As String() = Directory.GetFiles(theProj & "titles", "*.ttime")
+            Check(theTimings.Length > 0, theKind & ": no timing files")
+            For Each theTiming As String In theTimings
+                Dim theTimes As String() = File.ReadAllLines(theTiming)
+                Check(CDbl(theTimes(0)) >= 0 And CDbl(theTimes(0)) < CDbl(theTimes(1)) And CDbl(theTimes(1)) <= theLength, theKind & ": times " & String.Join("-", theTimes) & " outside " & theLength)
+            Next
+            Dim theJoined As String = String.Concat(theWords.Where(Function(w, i) i Mod 3 = 1).Select(Function(w) w.Substring(1)))
+            Check(WaitFor(Function() File.Exists(theProj & "step1/talk" & theKind & ".txt")), theKind & ": no joined text")
+            Check(File.ReadAllText(theProj & "step1/talk" & theKind & ".txt") = theJoined, theKind & ": the joined text is not the words")
+        Next
+    End Sub
+
+    Function Words(ByVal theRecords As String()) As String()
+        Return theRecords.Where(Function(w, i) i Mod 3 = 1).Select(Function(w) w.Substring(1)).ToArray()
+    End Function
+
+    Sub MixAlignsWordsWithScript()
+        Dim theFolder As String = NewFolder()
+        Dim theAudio As String = Speak(theSpeech, Path.Combine(theFolder, "talk.wav"))
+        Dim theHeard As String() = Words(Records(RunAuto(ShowMainWindow(), theAudio) & "step1/0.txt_1"))
+        ' The script is what was heard with its second word written otherwise.
+        Dim theScript As String = Path.Combine(theFolder, "script.txt")
+        Dim theNew As String = StrDup(theHeard(1).Length, "Q")
+        Dim theText As String = String.Concat(theHeard.Select(Function(w, i) If(i = 1, theNew, w)))
+        File.WriteAllText(theScript, theText)
+        Dim theForm As FormMain = ShowMainWindow()
+        Dim theAligned As String() = Words(Records(RunAuto(theForm, theAudio, theScript) & "step1/0.txt_1"))
+        Check(String.Concat(theAligned) = theText, "the words were not aligned with the script: " & String.Join(" ", theAligned))
+        Check(Not Messages.Any(Function(m) m.Contains("请检查文本")), "a close script got the length warning")
+        Check(Directory.GetFiles(theAudio & ".proj/titles", "*.ttime").Length > 0, "no titles from the aligned words")
+
+        Dim theFar As String = Path.Combine(theFolder, "far.txt")
+        File.WriteAllText(theFar, StrDup(400, "x"))
+        RunAuto(ShowMainWindow(), theAudio, theFar)
+        Check(Messages.Any(Function(m) m.Contains("请检查文本及相应的wav文件")), "a script far from the audio got no warning")
+    End Sub
+
+    Sub LongAudioIsRefused()
+        Dim theForm As FormMain = ShowMainWindow()
+        Dim theAudio As String = Path.Combine(NewFolder(), "long.wav")
+        Process.Start("ffmpeg", "-y -loglevel error -f lavfi -i sine=frequency=440:duration=120 """ & theAudio & """").WaitForExit()
+        Drop(theForm.tbxWav, theAudio)
+        theForm.btnTotalAI.PerformClick()
+        Check(Messages.Any(Function(m) m.StartsWith("Your audio is too long")), "two minutes of audio were not refused")
+        Check(Directory.GetFiles(theAudio & ".proj/step1").Length = 0, "the refused audio was cut")
+        Check(theForm.Visible And theForm.btnTotalAI.Enabled, "the window is not usable after the refusal")
+    End Sub
+
+    Sub WordCheckFindsReplacesAndSaves()
+        Dim theAudio As String = Speak(theSpeech, Path.Combine(NewFolder(), "talk.wav"))
+        Dim theForm As FormMain = ShowMainWindow()
+        Dim theProj As String = RunAuto(theForm, theAudio)
+        Dim theHeard As String() = Words(Records(theProj & "step1/0.txt_1"))
+        theForm.btnErrWordCheck.PerformClick()
+        Dim theShow As frmWordShow = Forms.frmWordShow
+        Check(theShow.Visible And theShow.pnlWord.Controls.Count = theHeard.Length, "the word check does not show the words")
+        Dim theWord As String = theHeard(1)
+        theShow.tbxSearchStr.Text = theWord
+        theShow.btnSearchNext.PerformClick()
+        Dim theFound As TextBox = theShow.pnlWord.Controls.OfType(Of TextBox).First(Function(b) b.SelectionLength > 0)
+        Check(theFound.Text.Contains(theWord), "find did not mark the word")
+        theShow.btnSearchAll.PerformClick()
+        Dim theCount As Integer = theHeard.Count(Function(w) w.Contains(theWord))
+        Check(theShow.lblCount.Text = "查找到" & theCount & "个", "find all counted " & theShow.lblCount.Text)
+        theShow.tbxReplaceStr.Text = "ZQ"
+        theShow.btnSearchNext.PerformClick()
+        theShow.btnReplaceNext.PerformClick()
+        Check(theForm.theWords.Count(Function(w) w.Contains("ZQ")) = 1, "replace did not change one word")
+        theShow.btnReplaceAll.PerformClick()
+        Check(theForm.theWords.Count(Function(w) w.Contains("ZQ")) = theCount, "replace all did not change every word")
+        theShow.btnSaveChanged.PerformClick()
+        Dim theSaved As String() = File.ReadAllLines(theProj & "New1.srt")
+        Check(theSaved.Length = theHeard.Length * 3 And theSaved.Count(Function(l) l.StartsWith("ぉ") And l.Contains("ZQ")) = theCount, "New1.srt does not hold the change")
+    End Sub
+
+End Module
