@@ -17,10 +17,7 @@ export MONO_IOMAP=all
 pids=()
 trap 'for p in "${pids[@]}"; do kill "$p" 2>/dev/null || true; done' EXIT
 if [ -z "$DISPLAY" ]; then
-    display=:$((50 + RANDOM % 40))
-    Xvfb "$display" -screen 0 1400x1000x24 >/dev/null 2>&1 & pids+=($!)
-    export DISPLAY=$display
-    sleep 2
+    exec xvfb-run -a -s "-screen 0 1400x1000x24" bash "$0" "$@"
 fi
 case "$1" in
 test) project=tests; exe=SelviRo.Tests.exe ;;
