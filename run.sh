@@ -12,13 +12,13 @@ if ! dpkg -s $need >/dev/null 2>&1; then
     $SUDO apt-get update -q
     DEBIAN_FRONTEND=noninteractive $SUDO apt-get install -y -q $need
 fi
+if [ -z "$DISPLAY" ]; then
+    exec xvfb-run -a -s "-screen 0 1400x1000x24" bash "$0" "$@"
+fi
 # Under Mono, MONO_IOMAP lets the program's paths with "\" reach the files they name.
 export MONO_IOMAP=all
 pids=()
 trap 'for p in "${pids[@]}"; do kill "$p" 2>/dev/null || true; done' EXIT
-if [ -z "$DISPLAY" ]; then
-    exec xvfb-run -a -s "-screen 0 1400x1000x24" bash "$0" "$@"
-fi
 case "$1" in
 test) project=tests; exe=SelviRo.Tests.exe ;;
 start) project=src; exe=SelviRo.exe ;;

@@ -33,10 +33,6 @@ Partial Module Tests
         End Using
     End Function
 
-    Function Records(ByVal theFile As String) As String()
-        Return File.ReadAllLines(theFile)
-    End Function
-
     Sub AutoAudioBecomesWordsAndTitles()
         For Each theKind As String In {".wav", ".mp3"}
             Dim theForm As FormMain = ShowMainWindow()
@@ -44,7 +40,7 @@ Partial Module Tests
             Dim theProj As String = RunAuto(theForm, theAudio)
             Check(File.Exists(theProj & "step1/0.txt") AndAlso New FileInfo(theProj & "step1/0.txt").Length > 0, theKind & ": no piece")
             Check(VendorLog().Contains("POST IATRemote theUserMail=&useType=使用时间免费版&clientCode=&Request_Remark=QueryFenmeNiaWavTxt_OnLine&wav=0.wav"), theKind & ": the piece was not uploaded")
-            Dim theWords As String() = Records(theProj & "step1/0.txt_1")
+            Dim theWords As String() = File.ReadAllLines(theProj & "step1/0.txt_1")
             Check(theWords.Length >= 9 AndAlso theWords.Length Mod 3 = 0, theKind & ": no words: " & String.Join(" ", theWords))
             Dim theLength As Double = AudioSeconds(theAudio)
             Dim theTimings As String() = Directory.GetFiles(theProj & "titles", "*.ttime")
@@ -53,7 +49,7 @@ Partial Module Tests
                 Dim theTimes As String() = File.ReadAllLines(theTiming)
                 Check(CDbl(theTimes(0)) >= 0 And CDbl(theTimes(0)) < CDbl(theTimes(1)) And CDbl(theTimes(1)) <= theLength, theKind & ": times " & String.Join("-", theTimes) & " outside " & theLength)
             Next
-            Dim theJoined As String = String.Concat(theWords.Where(Function(w, i) i Mod 3 = 1).Select(Function(w) w.Substring(1)))
+            Dim theJoined As String = String.Concat(Words(theWords))
             Check(WaitFor(Function() File.Exists(theProj & "step1/talk" & theKind & ".txt")), theKind & ": no joined text")
             Check(File.ReadAllText(theProj & "step1/talk" & theKind & ".txt") = theJoined, theKind & ": the joined text is not the words")
         Next
@@ -66,14 +62,14 @@ Partial Module Tests
     Sub MixAlignsWordsWithScript()
         Dim theFolder As String = NewFolder()
         Dim theAudio As String = Speak(theSpeech, Path.Combine(theFolder, "talk.wav"))
-        Dim theHeard As String() = Words(Records(RunAuto(ShowMainWindow(), theAudio) & "step1/0.txt_1"))
+        Dim theHeard As String() = Words(File.ReadAllLines(RunAuto(ShowMainWindow(), theAudio) & "step1/0.txt_1"))
         ' The script is what was heard with its second word written otherwise.
         Dim theScript As String = Path.Combine(theFolder, "script.txt")
         Dim theNew As String = StrDup(theHeard(1).Length, "Q")
         Dim theText As String = String.Concat(theHeard.Select(Function(w, i) If(i = 1, theNew, w)))
         File.WriteAllText(theScript, theText)
         Dim theForm As FormMain = ShowMainWindow()
-        Dim theAligned As String() = Words(Records(RunAuto(theForm, theAudio, theScript) & "step1/0.txt_1"))
+        Dim theAligned As String() = Words(File.ReadAllLines(RunAuto(theForm, theAudio, theScript) & "step1/0.txt_1"))
         Check(String.Concat(theAligned) = theText, "the words were not aligned with the script: " & String.Join(" ", theAligned))
         Check(Not Messages.Any(Function(m) m.Contains("请检查文本")), "a close script got the length warning")
         Check(Directory.GetFiles(theAudio & ".proj/titles", "*.ttime").Length > 0, "no titles from the aligned words")
@@ -99,7 +95,7 @@ Partial Module Tests
         Dim theAudio As String = Speak(theSpeech, Path.Combine(NewFolder(), "talk.wav"))
         Dim theForm As FormMain = ShowMainWindow()
         Dim theProj As String = RunAuto(theForm, theAudio)
-        Dim theHeard As String() = Words(Records(theProj & "step1/0.txt_1"))
+        Dim theHeard As String() = Words(File.ReadAllLines(theProj & "step1/0.txt_1"))
         theForm.btnErrWordCheck.PerformClick()
         Dim theShow As frmWordShow = Forms.frmWordShow
         Check(theShow.Visible And theShow.pnlWord.Controls.Count = theHeard.Length, "the word check does not show the words")

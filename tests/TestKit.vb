@@ -23,10 +23,6 @@ Module TestKit
         Return theMethod.Invoke(theObject, theArgs)
     End Function
 
-    Public Function GetPrivate(ByVal theObject As Object, ByVal theName As String) As Object
-        Return theObject.GetType().GetField(theName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(theObject)
-    End Function
-
     ''' <summary>Waits, keeping this thread's windows alive, until theCondition holds or the time is up.</summary>
     Public Function WaitFor(ByVal theCondition As Func(Of Boolean), Optional ByVal theSeconds As Integer = 20) As Boolean
         Dim theEnd As Date = Now.AddSeconds(theSeconds)
