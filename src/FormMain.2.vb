@@ -359,7 +359,7 @@ Partial Public Class FormMain
             End While
             ' The pice.over marker is written only after every piece. State 2 then ends the loop
             ' in ShowSplit.
-            IO.File.Create(tbxWav.Text & ".proj\step2\" & "pice.over")
+            IO.File.Create(tbxWav.Text & ".proj\step2\" & "pice.over").Dispose()
             theTd_SplitAudioToPice_State = 2
             Waiting(5)
             pgbProcessing.Value = 100

@@ -425,6 +425,9 @@ Partial Public Class FormMain
         pgbProcessing_Value_Float = pgbProcessing.Value
 
         saveProj()
+        ' The recognition is done: btnTotalAI_Click finds this file and reuses the words until
+        ' cbxReRecognite is ticked.
+        File.CreateText(Trim(tbxWav.Text) & ".azure.txt").Dispose()
         theProcessStep = "开始编码"
     End Function
 
@@ -478,7 +481,7 @@ Partial Public Class FormMain
     ''' Shows the recognised words of the open project in frmWordShow, one box a word, to find and
     ''' replace. theTimes1, theWords and theTimes2 take each word's start, text and end from the
     ''' pieces' .txt_1 records, in piece order; an edit in a box goes back to theWords, which
-    ''' frmWordShow saves to New1.srt.
+    ''' frmWordShow saves as the project's records for the next run.
     ''' </summary>
     Private Sub btnErrWordCheck_Click(sender As Object, e As EventArgs) Handles btnErrWordCheck.Click
         Try

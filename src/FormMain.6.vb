@@ -404,9 +404,10 @@ Partial Public Class FormMain
                 Next
 
                 ' Filled characters come from the hand file and can include line breaks, which
-                ' would corrupt the three-line record format.
-                theSens(iSen).word = Replace(theSens(iSen).word, vbNewLine, "")
-                theSens(iSen).word = Replace(theSens(iSen).word, vbCrLf, "")
+                ' would corrupt the three-line record format. A CR+LF pair can be spread over two
+                ' sentences, so CR and LF are removed one by one.
+                theSens(iSen).word = Replace(theSens(iSen).word, vbCr, "")
+                theSens(iSen).word = Replace(theSens(iSen).word, vbLf, "")
                 theSens(iSen).word = Trim(theSens(iSen).word)
 
                 If theSens(iSen).word <> "" Then

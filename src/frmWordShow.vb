@@ -28,13 +28,16 @@ Public Class frmWordShow
                 ' wait between tries.
                 Do While IsPageOK = False
                     Try
-                        ' Each entry is written as three lines: theTimes1, the word with the "ぉ"
+                        ' Each entry is written as three lines: theTimes1, the word with the "w"
                         ' prefix, then theTimes2. Both time arrays must be at least as long as
-                        ' theWords.
-                        Dim ObjWriter = New StreamWriter(Trim(FormMain.tbxWav.Text) & ".proj\New1.srt")
+                        ' theWords. The words replace the pieces' records, which the next run reads.
+                        For Each theFile As String In Directory.GetFiles(Trim(FormMain.tbxWav.Text) & ".proj\step1", "*.txt_1")
+                            File.Delete(theFile)
+                        Next
+                        Dim ObjWriter = New StreamWriter(Trim(FormMain.tbxWav.Text) & ".proj\step1\0.txt_1")
                         For A = 0 To FormMain.theWords.Length - 1
                             ObjWriter.WriteLine(FormMain.theTimes1(A))
-                            ObjWriter.WriteLine("ぉ" + FormMain.theWords(A))
+                            ObjWriter.WriteLine("w" + FormMain.theWords(A))
                             ObjWriter.WriteLine(FormMain.theTimes2(A))
                         Next
                         ObjWriter.Close()

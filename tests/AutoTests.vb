@@ -74,6 +74,23 @@ Partial Module Tests
         Check(Not Messages.Any(Function(m) m.Contains("请检查文本")), "a close script got the length warning")
         Check(Directory.GetFiles(theAudio & ".proj/titles", "*.ttime").Length > 0, "no titles from the aligned words")
 
+        ' A script of three lines, with CR+LF and with LF, is aligned into whole records.
+        Dim theThird As Integer = theHeard.Length \ 3
+        Dim theLines As String() = {String.Concat(theHeard.Take(theThird)), String.Concat(theHeard.Skip(theThird).Take(theThird)), String.Concat(theHeard.Skip(theThird * 2))}
+        For Each theEnd As String In {vbCrLf, vbLf}
+            theScript = Path.Combine(theFolder, "lines" & theEnd.Length & ".txt")
+            File.WriteAllText(theScript, String.Join(theEnd, theLines))
+            For Each theTiming As String In Directory.GetFiles(theAudio & ".proj/titles", "*.ttime")
+                File.Delete(theTiming)
+            Next
+            RunAuto(ShowMainWindow(), theAudio, theScript)
+            Dim theRecords As String() = File.ReadAllLines(theAudio & ".proj/step1/0.txt_1")
+            Check(theRecords.Length Mod 3 = 0 AndAlso theRecords.Where(Function(l, i) i Mod 3 <> 1).All(Function(t) IsNumeric(t)), "the script's line breaks split a record: " & String.Join("|", theRecords))
+            Check(String.Concat(Words(theRecords)) = String.Concat(theLines), "the words are not the script's")
+            Dim theTimings As String() = Directory.GetFiles(theAudio & ".proj/titles", "*.ttime")
+            Check(theTimings.Length > 0 AndAlso theTimings.All(Function(t) File.ReadAllLines(t).All(Function(x) CDbl(x) >= 0 And CDbl(x) <= AudioSeconds(theAudio))), "no timings inside the audio from a script of three lines")
+        Next
+
         Dim theFar As String = Path.Combine(theFolder, "far.txt")
         File.WriteAllText(theFar, StrDup(400, "x"))
         RunAuto(ShowMainWindow(), theAudio, theFar)
@@ -113,9 +130,37 @@ Partial Module Tests
         Check(theForm.theWords.Count(Function(w) w.Contains("ZQ")) = 1, "replace did not change one word")
         theShow.btnReplaceAll.PerformClick()
         Check(theForm.theWords.Count(Function(w) w.Contains("ZQ")) = theCount, "replace all did not change every word")
+        ' Save reruns the project: the saved words become its titles, with no new upload.
+        Dim theUploads As Integer = Uploads()
+        Check(WaitFor(Function() File.Exists(theProj & "step1/talk.wav.txt")), "the first run wrote no joined text")
+        File.Delete(theProj & "step1/talk.wav.txt")
         theShow.btnSaveChanged.PerformClick()
-        Dim theSaved As String() = File.ReadAllLines(theProj & "New1.srt")
-        Check(theSaved.Length = theHeard.Length * 3 And theSaved.Count(Function(l) l.StartsWith("ぉ") And l.Contains("ZQ")) = theCount, "New1.srt does not hold the change")
+        Dim theSaved As String() = File.ReadAllLines(theProj & "step1/0.txt_1")
+        Check(Directory.GetFiles(theProj & "step1", "*.txt_1").Length = 1 And theSaved.Length = theHeard.Length * 3 And Words(theSaved).Count(Function(w) w.Contains("ZQ")) = theCount, "the saved words are not the project's words")
+        Check(Uploads() = theUploads, "the rerun after Save uploaded the audio again")
+        Dim theStarts As Double() = theSaved.Where(Function(l, i) i Mod 3 = 0).Select(Function(t) CDbl(t)).ToArray()
+        Dim theEnds As Double() = theSaved.Where(Function(l, i) i Mod 3 = 2).Select(Function(t) CDbl(t)).ToArray()
+        Dim theTimings As String() = Directory.GetFiles(theProj & "titles", "*.ttime")
+        Check(theTimings.Length > 0 AndAlso theTimings.All(Function(t) theStarts.Contains(CDbl(File.ReadAllLines(t)(0))) And theEnds.Contains(CDbl(File.ReadAllLines(t)(1)))), "the timings are not the saved words' times")
+        Check(WaitFor(Function() File.Exists(theProj & "step1/talk.wav.txt")) AndAlso File.ReadAllText(theProj & "step1/talk.wav.txt") = String.Concat(theForm.theWords), "the rerun did not read the saved words")
+    End Sub
+
+    Function Uploads() As Integer
+        Return Split(VendorLog(), "&wav=0.wav").Length - 1
+    End Function
+
+    Sub AutoRunsAgainInOneStart()
+        Dim theForm As FormMain = ShowMainWindow()
+        Dim theAudio As String = Speak(theSpeech, Path.Combine(NewFolder(), "talk.wav"))
+        Dim theProj As String = RunAuto(theForm, theAudio)
+        Dim theUploads As Integer = Uploads()
+        For Each theTiming As String In Directory.GetFiles(theProj & "titles", "*.ttime")
+            File.Delete(theTiming)
+        Next
+        Raise(theForm.cbxReRecognite, "OnClick")
+        theForm.btnTotalAI.PerformClick()
+        Check(Uploads() = theUploads + 1, "a ticked re-recognition did not upload the audio again")
+        Check(Directory.GetFiles(theProj & "titles", "*.ttime").Length > 0, "the second run in one start wrote no timing files")
     End Sub
 
 End Module

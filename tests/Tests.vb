@@ -23,9 +23,10 @@ Partial Module Tests
         Test("hand and srt: a missing script or subtitle file gets the program's message", AddressOf MissingScriptOrSubtitleGetsMessage)
         Test("srt: a dropped subtitle file becomes timing files", AddressOf SrtCaptionsBecomeTimingFiles)
         Test("auto: a .wav and an .mp3 become pieces, recognised words, timings and the joined text", AddressOf AutoAudioBecomesWordsAndTitles)
-        Test("mix: the words are aligned with a close script, a far one is warned of", AddressOf MixAlignsWordsWithScript)
+        Test("auto: a second run in one start, with re-recognition ticked, uploads again and writes timings", AddressOf AutoRunsAgainInOneStart)
+        Test("mix: the words are aligned with a close script and one of three lines, a far one is warned of", AddressOf MixAlignsWordsWithScript)
         Test("gate: two minutes of audio are refused", AddressOf LongAudioIsRefused)
-        Test("word check: find, find all, replace, replace all and save", AddressOf WordCheckFindsReplacesAndSaves)
+        Test("word check: find, find all, replace, replace all; Save reruns from the saved words", AddressOf WordCheckFindsReplacesAndSaves)
     End Sub
 
 End Module
