@@ -7,7 +7,7 @@ cd "$(dirname "$0")"
 here=$(pwd)
 SUDO=; [ "$(id -u)" = 0 ] || SUDO=sudo
 need="mono-devel libmono-system-windows-forms4.0-cil libmono-i18n4.0-all xvfb xauth x11-utils ffmpeg xdg-utils
-      pocketsphinx pocketsphinx-en-us espeak-ng"
+      pocketsphinx pocketsphinx-en-us espeak-ng fonts-wqy-microhei"
 if ! dpkg -s $need >/dev/null 2>&1; then
     $SUDO apt-get update -q
     DEBIAN_FRONTEND=noninteractive $SUDO apt-get install -y -q $need

@@ -141,7 +141,11 @@ Partial Module Tests
         Check(Not Forms.frmTutorial.Visible, "the tutorial's button did not hide it")
         theForm.btnFeedback.PerformClick()
         Check(Forms.frmFeedBack.Visible, "the feedback window did not open")
-        Forms.frmFeedBack.Hide()
+        Forms.frmFeedBack.tbxMail.Text = "demo@selviro.test"
+        Forms.frmFeedBack.tbxSuggestion.Text = "Bigger captions, please"
+        Forms.frmFeedBack.btnSubmit.PerformClick()
+        Check(VendorLog().Contains("POST register.asmx/FeedBack email=demo@selviro.test&suggestion=Bigger captions, please"), "the feedback did not reach the server")
+        Check(Not Forms.frmFeedBack.Visible, "Submit did not close the feedback window")
     End Sub
 
 End Module

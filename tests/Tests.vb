@@ -11,7 +11,7 @@ Partial Module Tests
         Test("projects: a subtitle file's project is made, saved and reopened", AddressOf SubtitleProjectIsCreatedAndReopened)
         Test("title template: a .psd sets width and height", AddressOf PsdTemplateSetsSize)
         Test("language: every window switches and the choice is kept", AddressOf LanguageSwitchesEveryWindowAndIsKept)
-        Test("windows: tutorial and feedback open, the tutorial hides", AddressOf TutorialAndFeedbackOpen)
+        Test("windows: tutorial and feedback open, the tutorial hides, feedback is sent", AddressOf TutorialAndFeedbackOpen)
         Test("account: log in, wrong password, empty fields, remember, log out", AddressOf LogInAndOut)
         Test("account: auto-login at the next start, then Cancel", AddressOf AutoLoginAndCancel)
         Test("update: a newer version on the server shows the update window", AddressOf UpdateCheckShowsNewerVersion)

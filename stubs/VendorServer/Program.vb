@@ -1,5 +1,5 @@
-' Stand-in for the vendor's web server at theRootURL (sign-in, update check, reports and speech
-' recognition), which cannot be had. A plain HttpListener on 127.0.0.1 with only the routes the
+' Stand-in for the vendor's web server at theRootURL (sign-in, update check, reports, feedback
+' (register.asmx/FeedBack) and speech recognition), which cannot be had. A plain HttpListener on 127.0.0.1 with only the routes the
 ' program calls; it answers from what it is sent and appends every request it receives to the
 ' log file, where tests read it. Accounts come from a file ("mail|password|nickname" a line) and
 ' are always unpaid: money 0 and no VIP plan. Speech is recognised from the uploaded audio by
@@ -98,7 +98,7 @@ Module Program
                 End SyncLock
             Case Else
                 ' logout/<mail>/<password>, logOut, register.asmx/fl_import_code, the run report,
-                ' user/upgrageBBS and Del_RemoteFile are only recorded.
+                ' user/upgrageBBS, Del_RemoteFile and register.asmx/FeedBack are only recorded.
                 Return "OK"
         End Select
     End Function
