@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # SelviRo's one script.
 #   bash run.sh test   installs what is needed (Debian packages), builds and runs the tests
-#   bash run.sh start  builds and starts the program, under Xvfb when no DISPLAY is set
+#   bash run.sh start  builds and starts the program, under Xvfb when no display answers
 set -e
 cd "$(dirname "$0")"
 here=$(pwd)
@@ -12,7 +12,7 @@ if ! dpkg -s $need >/dev/null 2>&1; then
     $SUDO apt-get update -q
     DEBIAN_FRONTEND=noninteractive $SUDO apt-get install -y -q $need
 fi
-if [ -z "$DISPLAY" ]; then
+if ! xdpyinfo >/dev/null 2>&1; then
     exec xvfb-run -a -s "-screen 0 1400x1000x24" bash "$0" "$@"
 fi
 # Under Mono, MONO_IOMAP lets the program's paths with "\" reach the files they name.
