@@ -11,7 +11,8 @@ Partial Public Class FormMain
     Inherits Form
 
     ''' <summary>
-    ''' Returns the split point in seconds, or 0 when the waveform image cannot be loaded.
+    ''' Returns the split point in seconds, or 0 when the waveform image cannot be loaded or
+    ''' shows no valley.
     ''' </summary>
     Private Function getMaxSplitTime(theWavFile As String, theFfmpegFile As String, theImgCacheFolder As String) As Single
         Dim yyyySecondsInClient As Double = 55
@@ -25,7 +26,7 @@ Partial Public Class FormMain
         yyy44100WidthInClient = CInt(Time1 / 55 * 1800)
         Call executeCMD_getINFO(Application.StartupPath, "ffmpeg  -i " & Chr(34) & theWavFile & Chr(34) & " -filter_complex " & Chr(13) & _
                                 "showwavespic=s=" & yyy44100WidthInClient & "*" & yyyAudioHeightInClient & ":colors=White -draw fill " & Chr(13) &
-                                " -y " & theImgCacheFolder & "\paaa.png")
+                                " -y " & Chr(34) & theImgCacheFolder & "\paaa.png" & Chr(34))
         Call fl_Time.WaitingSeconds(1)
         Dim BigPic As Bitmap
         Try
@@ -42,13 +43,15 @@ Partial Public Class FormMain
         BigPic.Dispose()
         Dim stuAudioDatArr As FormMain.struAudioDale
         Dim isFindd As Boolean = False
-        ' Retries with no pause, and the loop only ends once the delete succeeds.
-        While isFindd = False
+        Dim theTries As Integer = 0
+        ' Tries the delete up to 10 times, 0.1 s apart; a picture that stays held is left behind.
+        While isFindd = False And theTries < 10
             Try
                 File.Delete(theImgCacheFolder & "\paaa.png")
                 isFindd = True
             Catch ex As Exception
-
+                theTries += 1
+                fl_Time.Waiting(100)
             End Try
         End While
 
@@ -124,6 +127,7 @@ Partial Public Class FormMain
                 End If
             Next
         Next
+        my_img.Dispose()
         ' Drops interior points of runs of consecutive columns, keeping the run ends: columns
         ' 5,6,7,8 become 5,8. The first and last entries are always kept.
         For g = 1 To arrAA.Count - 2
@@ -174,7 +178,8 @@ Partial Public Class FormMain
         Next
         arrww = qihou
 
-        ' An empty list gives a zero-length array, and reading element 0 at the end then throws.
+        ' No valley at all gives no split point: 0, as for a picture that cannot be loaded.
+        If arrAA.Count = 0 Then Return 0.0!
         Dim arraryACu(arrAA.Count - 1) As struAudioDale
         Dim intGui As Integer = 0
         For Each sds As struAudioDale In arrAA
@@ -188,8 +193,8 @@ Partial Public Class FormMain
             intGui += 1
         Next
 
-        ' Starts at 1, so element 0 keeps a score of 0. A zero Width or Height also scores 0.
-        For ii = 1 To arraryACu.Length - 1
+        ' A zero Width or Height scores 0.
+        For ii = 0 To arraryACu.Length - 1
             GetDaleWidth(arraryACu(ii), arrww)
             If arraryACu(ii).Width <> 0 And arraryACu(ii).Height <> 0 Then
                 arraryACu(ii).SplitAmount = arraryACu(ii).Width + arraryACu(ii).Height

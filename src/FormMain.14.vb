@@ -25,10 +25,10 @@ Partial Public Class FormMain
                             ' This is switched off before the worker starts, so control access
                             ' from that thread raises no cross-thread exception.
                             Control.CheckForIllegalCrossThreadCalls = False
-                            ' An init.txt under the audio path means the split was already done.
+                            ' An init.txt in the audio's project folder means the split was already done.
                             ' The split thread is created but not started, and its state is set to
                             ' 2 so the guard below still treats it as idle.
-                            If System.IO.File.Exists(Trim(Me.tbxWav.Text) & "\init.txt") = False Then
+                            If System.IO.File.Exists(Trim(Me.tbxWav.Text) & ".proj\init.txt") = False Then
                                 theTd_SplitAudioToPice.Start()
                                 ' Join blocks this click until the split thread ends, so
                                 ' transcription never starts before the clips are written.
@@ -85,15 +85,15 @@ Partial Public Class FormMain
     ''' </summary>
     Private Sub btnTransAgin_Click(sender As System.Object, e As System.EventArgs)
         Try
-            File.Delete(Trim(tbxWav.Text) & "\init.txt")
+            File.Delete(Trim(tbxWav.Text) & ".proj\init.txt")
             Dim aFiles As String() = Directory.GetFiles(Trim(tbxWav.Text) & "\Pice", "*.mp3")
             For i = 0 To aFiles.Length - 1 Step +1
                 File.Delete(aFiles(i))
             Next
-            btnTrans_Click(sender, e)
         Catch ex As Exception
 
         End Try
+        btnTrans_Click(sender, e)
     End Sub
 #End Region
 
@@ -242,6 +242,7 @@ Partial Public Class FormMain
 
         Dim S2a As StreamReader = New StreamReader(Me.tbxTextHand.Text, theFileEncode)
         Dim s2AllA As String = S2a.ReadToEnd
+        S2a.Close()
         ' The text is decoded twice, once with the detected encoding and once as UTF-8. The UTF-8
         ' text replaces the first only when it is strictly shorter.
         If s2AllA.Length < theLen Then s2All = s2AllA
@@ -289,9 +290,7 @@ Partial Public Class FormMain
             theDialog.Description = "请选择文件夹"
             theDialog.ShowNewFolderButton = True
             theDialog.SelectedPath = Trim(Me.tbxWav.Text) & "\TitleFolder"
-            theDialog.ShowDialog()
-
-            If (theDialog.SelectedPath <> "") Then
+            If theDialog.ShowDialog() = DialogResult.OK AndAlso theDialog.SelectedPath <> "" Then
                 Me.tbxTitleFolder.Text = theDialog.SelectedPath
             End If
         End Using

@@ -68,6 +68,7 @@ Partial Public Class FormMain
         Dim imgBit As Bitmap = Bitmap.FromFile(Application.StartupPath & ".\Imgs\save.layout.png")
 
         Dim theLocation As Point = fl_Image.FindIMG_In_IMG3(theBitMap, imgBit, 15, 15, 77)
+        imgBit.Dispose()
 
         ' The match position is relative to the captured strip, so the same 540/190 offset is
         ' added back before clicking.
@@ -318,8 +319,9 @@ Partial Public Class FormMain
             '将DOS的输出保存到实例化的StreamReader中
             Dim sr As StreamReader = p.StandardOutput
             Dim se As StreamReader = p.StandardError
-            '捕获输出
-            Dim getmsg As String = sr.ReadToEnd() + se.ReadToEnd()
+            '捕获输出, standard error read beside standard output so neither pipe fills
+            Dim theErr As Threading.Tasks.Task(Of String) = se.ReadToEndAsync()
+            Dim getmsg As String = sr.ReadToEnd() + theErr.Result
             '等待命令完成，否则下面的Close会将其强行退出
             p.WaitForExit()
             '关闭实例化的StreamReader
@@ -417,9 +419,10 @@ Partial Public Class FormMain
         Dim M As Integer = CInt(Math.Truncate((theSeconds - H * 3600) / 60))
         Dim TruncS As Single = Math.Truncate(theSeconds - H * 3600 - M * 60)
         ' Frames are the rounded fraction times the rate. 65.5 s at 25 gives "0:1:5:12", because
-        ' Math.Round rounds 12.5 to the even 12. A fraction of 0.99 gives frame 25, with no carry
-        ' into the seconds.
+        ' Math.Round rounds 12.5 to the even 12. A fraction that rounds up to a whole second, such
+        ' as 0.99, carries into the next second: 65.99 s gives "0:1:6:0".
         Dim RoundFS As Single = Math.Round((theSeconds - H * 3600 - M * 60 - Math.Truncate(theSeconds - H * 3600 - M * 60)) * theRate)
+        If RoundFS >= theRate Then Return secondsToHHMMSSFF(Math.Ceiling(theSeconds), theRate)
         Dim theStr As String = H & ":" & M & ":" & TruncS & ":" & RoundFS
         Return theStr
     End Function

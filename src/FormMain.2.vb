@@ -163,7 +163,7 @@ Partial Public Class FormMain
     End Sub
 
     Private Function setPtTState(a As Integer) As Integer
-
+        theTd_PiceToText_State = a
     End Function
 
     Private Function getPtTState(a As Integer) As Integer

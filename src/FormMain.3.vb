@@ -19,7 +19,7 @@ Partial Public Class FormMain
         ' The first number in s= is the picture width, so this gives one column per 0.01 of the
         ' duration: a duration of 60 makes 6000 columns. theWidth, 120, is the picture height.
         theHeight = theDuration / theStepValue
-        Dim ffrunstring As String = LRS.Main_Form_FF_EXEFileName + " -i " + """" + theAudioFileName + """" + " -filter_complex showwavespic=split_channels=0:s=" + CStr(theHeight) + "x" + CStr(theWidth) + ":colors=red -frames:v 1 " + """" + Trim(theAudioFileName) + LRS.FormMain_splitPic3SavedFileNameTKT + """"
+        Dim ffrunstring As String = """" + Application.StartupPath + LRS.Main_Form_FF_EXEFileName + """" + " -i " + """" + theAudioFileName + """" + " -filter_complex showwavespic=split_channels=0:s=" + CStr(theHeight) + "x" + CStr(theWidth) + ":colors=red -frames:v 1 " + """" + Trim(theAudioFileName) + LRS.FormMain_splitPic3SavedFileNameTKT + """"
         executeCMD_getINFO("", ffrunstring)
         ' The picture is opened right after this pause, so the converter must have written it by
         ' then.
@@ -302,7 +302,8 @@ Partial Public Class FormMain
                     End If
                 Next
                 If DowntheDaleBool Then
-                    ' The last valley is added only when it stays separate from the one before it.
+                    aDale_Join2_List.Add(aDowntheDale)
+                    ' The last valley is added, after the one before it, only when it stays separate.
                     If i = (theRiseList.Count - 2) Then
                         aDale_Join2_List.Add(aRisetheDale)
                     End If
@@ -312,8 +313,8 @@ Partial Public Class FormMain
                     ' The list holds copies of the structure, so the flag only takes effect once
                     ' the changed copy is stored back.
                     theRiseList(i + 1) = aRisetheDale
+                    aDale_Join2_List.Add(aDowntheDale)
                 End If
-                aDale_Join2_List.Add(aDowntheDale)
             End If
         Next
         theRiseList.Clear()
@@ -341,12 +342,13 @@ Partial Public Class FormMain
                     aDowntheDale.theTime = (aDowntheDale.theTime + aRisetheDale.theTime) / 2
                     aRisetheDale.RemoveMe = True
                     theRiseList(i + 1) = aRisetheDale
+                    aDale_Join_List.Add(aDowntheDale)
                 Else
+                    aDale_Join_List.Add(aDowntheDale)
                     If i = (theRiseList.Count - 2) Then
                         aDale_Join_List.Add(aRisetheDale)
                     End If
                 End If
-                aDale_Join_List.Add(aDowntheDale)
             End If
         Next
         theRiseList.Clear()
@@ -384,6 +386,7 @@ Partial Public Class FormMain
                         End If
                     Else
                         newri.Add(aRisetheDale)
+                        If i = (theDownList.Count - 2) Then newri.Add(aNextRisetheDale)
                     End If
                 Else
                     BoliBool = True
@@ -453,10 +456,8 @@ Partial Public Class FormMain
             CalDaleSplitAmount(aAudioDales(i), theDownList, B2)
             ' Converts a column back to duration units: column 1500 gives 15.
             aAudioDales(i).theTime = aAudioDales(i).theTime * theStepValue
-            If i = aAudioDales.Length - 1 Then
-                aAudioDales(i).theTime = aAudioDales(i).theTime * 2
-            End If
         Next
+        B2.Dispose()
         ' Removes the last three characters, so a name with a three-letter extension keeps its dot
         ' before the CSV extension.
         Dim aCSVFileName As String = Strings.Left(theAudioFileName, theAudioFileName.Length - 3) + LRS.FormMain_csvExtFileNameTKT
@@ -470,6 +471,7 @@ Partial Public Class FormMain
             aStreamWriter.WriteLine()
         Next
         aStreamWriter.Close()
+        Return aAudioDales
     End Function
 
 End Class

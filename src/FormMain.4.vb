@@ -64,10 +64,10 @@ Partial Public Class FormMain
                             tbxProcessing.Text = "正在识别音频内容..."
                         Else
                             tbxProcessing.Text = "The audio content is being identified..."
-                            Waiting(1)
-                            pgbProcessing.Value = 0
-                            pgbProcessing_Value_Float = pgbProcessing.Value
                         End If
+                        Waiting(1)
+                        pgbProcessing.Value = 0
+                        pgbProcessing_Value_Float = pgbProcessing.Value
                         ' With fewer than two pieces k never reaches 1, so thread1 is not joined
                         ' here and thread2 and thread3 never start.
                         thread2.Start()
@@ -128,16 +128,16 @@ Partial Public Class FormMain
                             '7. 请求服务器是否接收完成...
 
                             Dim ttResponseCount As Integer = 0
-                            ' A reply of "1", or any reply containing the character 8 anywhere,
-                            ' counts as not ready. The counter grows by 3 per wait and is checked
-                            ' before waiting, so the loop stops on the 22nd not-ready reply.
+                            ' A reply of "1" or of "8" counts as not ready. The counter grows by 3
+                            ' per wait and is checked before waiting, so the loop stops on the
+                            ' 22nd not-ready reply.
                             ' Stopping leaves tEchoFlag False. After the delete request below, the
                             ' outer loop then uploads the same piece again, with tTryNumber reset
                             ' to 0.
                             Do While (tEchoFlag = False)
                                 response = client.Execute(request)
 
-                                If response.Content <> "1" And (InStr(response.Content, "8") = 0) Then
+                                If response.Content <> "1" And response.Content <> "8" Then
                                     ' .theUsedTime holds the offset added to every time after the
                                     ' server value is divided by 100. Text that does not convert
                                     ' to Single throws and falls to the Catch below.
@@ -220,7 +220,7 @@ Partial Public Class FormMain
                                                     m.word = "w" & theWordArr.Item(i)
 
                                                     '计算每个字的开始和结束时间.............................................................
-                                                    If theMatches.Count > i Then
+                                                    If theMatches.Count > i + 1 Then
 
                                                         m.startTime = CSng(Int(GetAfter(theMatches.Item(i + 1).Value, ","))) / 100 + theUsedTime
                                                     Else
@@ -228,7 +228,7 @@ Partial Public Class FormMain
                                                     End If
 
                                                     '如果当前字符和上一个字符连接,以前一个字符结尾的时间为当前字符的开始时间............
-                                                    If theMatches.Count > i Then
+                                                    If theMatches.Count > i + 1 Then
                                                         thePreEndTimeString = GetAfter(theMatches.Item(i + 1).Value, ",")
                                                     Else
                                                         thePreEndTimeString = "0"
@@ -243,7 +243,7 @@ Partial Public Class FormMain
                                                     End If
 
                                                     If i < theWordArr.Count - 1 Then
-                                                        If theMatches.Count > i + 1 Then
+                                                        If theMatches.Count > i + 2 Then
                                                             m.endTime = CSng(Int(GetAfter(theMatches.Item(i + 2).Value, ","))) / 100 + theUsedTime
 
                                                             If GetAfter(theMatches.Item(i + 2).Value, ",") = "0" Then
@@ -437,9 +437,10 @@ Partial Public Class FormMain
     ''' the count of .txt_1 files. Returns False on any exception.
     ''' </summary>
     Public Function TotalText() As Boolean
+        Dim thesw As StreamWriter = Nothing
         Try
             Dim tempLine As String
-            Dim thesw As StreamWriter = New StreamWriter(Trim(tbxWav.Text) & theWavDir & getFileName_From_TotalPath(Trim(tbxWav.Text)) & ".txt")
+            thesw = New StreamWriter(Trim(tbxWav.Text) & theWavDir & getFileName_From_TotalPath(Trim(tbxWav.Text)) & ".txt")
             Dim strFiles As String() = Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "*.txt_1")
             Dim tI As Integer
             For tI = 0 To strFiles.Length - 1
@@ -471,6 +472,7 @@ Partial Public Class FormMain
 
             TotalText = True
         Catch ex As Exception
+            If thesw IsNot Nothing Then thesw.Close()
             TotalText = False
         End Try
 

@@ -41,7 +41,7 @@ Partial Public Class FormMain
                                 临时B3 = InStr(theLine, "result_type")
                             End If
 
-                            If InStr(theLine, "result") > 0 AndAlso 临时A1 = 0 AndAlso 临时A2 = 0 AndAlso 临时A3 = 0 AndAlso 临时B1 = 0 AndAlso 临时B2 = 0 AndAlso 临时B3 = 0 Then
+                            If theLine <> "" AndAlso InStr(theLine, "result") = 0 AndAlso 临时A1 = 0 AndAlso 临时A2 = 0 AndAlso 临时A3 = 0 AndAlso 临时B1 = 0 AndAlso 临时B2 = 0 AndAlso 临时B3 = 0 Then
 
                                 s = s & Strings.Right(theLine, theLine.Length - 1)
 
@@ -153,7 +153,7 @@ Partial Public Class FormMain
                     Else
                         MsgBox("ERROR！Please Check If There's No Internet，Then Reopen The Software！", vbOKOnly, "软件提示")
                     End If
-                    ' Jumps past the combined file and the state change, so the pieces that remain
+                    ' Jumps past the combined file to the state change, so the pieces that remain
                     ' are not sent.
                     GoTo Flag0
                 End Try
@@ -188,7 +188,18 @@ Partial Public Class FormMain
                 Dim content As Byte() = File.ReadAllBytes(sfile)
                 Dim options As Dictionary(Of String, Object) = New Dictionary(Of String, Object) From {{"lan", 1536}}
                 client.Timeout = 120000
-                Dim result As Newtonsoft.Json.Linq.JObject = client.Recognize(content, "pcm", 16000, options)
+                Dim result As Newtonsoft.Json.Linq.JObject
+                Try
+                    result = client.Recognize(content, "pcm", 16000, options)
+                Catch ex As Exception
+                    If Me.cbxUILanguage.Checked = True Then
+                        MsgBox("百度语音出错了，可能是网络问题。请检查网络。", vbOKOnly, "软件提示")
+                    Else
+                        MsgBox("ERROR！Please Check If There's No Internet，Then Reopen The Software！", vbOKOnly, "软件提示")
+                    End If
+                    sw.Close()
+                    GoTo Flag0
+                End Try
                 Dim theStr As String
                 Try
                     theStr = result.GetValue("result").ToString()
@@ -199,8 +210,8 @@ Partial Public Class FormMain
                     Else
                         MsgBox("ERROR！Please Try To Del Some Internet Speed，Or Reopen The Software！", vbOKOnly, "软件提示")
                     End If
-
-
+                    sw.Close()
+                    GoTo Flag0
                 End Try
                 theStr = Mid(theStr, 2, theStr.Length - 2)
                 theStr = fl_String.GetBetween(theStr, """", """")
@@ -226,10 +237,11 @@ Partial Public Class FormMain
         Next
         sw.Close()
         Me.tbxProcessing.Text = "生成成功！"
-        Dim P As DelegatePiceToTextState = AddressOf setPtTState
-        ' Invoke runs setPtTState on the UI thread. State 2 ends the loops in showText.
-        Me.Invoke(P, 2)
 Flag0:
+        Dim P As DelegatePiceToTextState = AddressOf setPtTState
+        ' Invoke runs setPtTState on the UI thread. State 2 ends the loops in showText, also
+        ' after a failed piece.
+        Me.Invoke(P, 2)
     End Function
 
 End Class

@@ -3,6 +3,7 @@ Partial Public Class FormMain
     Inherits Form
 
     Private Function TextRevise() As Boolean
+        Dim sr As StreamReader = Nothing
         Try
             If cbxUILanguage.Checked = True Then
                 tbxProcessing.Text = "I'm Checking the Text and Divide."
@@ -27,7 +28,6 @@ Partial Public Class FormMain
             ' Every .txt_1 file of the pieces is input. Each record is three lines (start time,
             ' text, end time), and all files are read as one continuous character stream.
             Dim fileNames() As String = Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "*.txt_1")
-            Dim sr As StreamReader
             Dim i As Integer = 0
             Dim iChr As Integer = 0
             Dim iSen As Integer = 0
@@ -70,6 +70,7 @@ Partial Public Class FormMain
 
             sr = New StreamReader(tbxTextHand.Text)
             Dim handText As String = sr.ReadToEnd
+            sr.Close()
             Dim theHandWord() As struWord
             ReDim theHandWord(handText.Length - 1)
             For iWord = 0 To handText.Length - 1
@@ -377,16 +378,20 @@ Partial Public Class FormMain
 
             ' The input files are deleted before 0.txt_1 is written, so the new file is not
             ' removed. 0.txt_1 is then the only piece record, which TextToTitle2 reads.
-            ' Deletion is retried until it succeeds.
+            ' Deletion is tried up to 10 times, 0.1 s apart; a file that stays held ends the run.
             fileNames = Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "*.txt_1")
             For iFile = 0 To fileNames.Length - 1
                 If File.Exists(fileNames(iFile)) Then
                     Dim Done As Boolean = False
+                    Dim theTries As Integer = 0
                     While Done = False
                         Try
                             File.Delete(fileNames(iFile))
                             Done = True
                         Catch ex As Exception
+                            theTries += 1
+                            If theTries = 10 Then Throw
+                            fl_Time.Waiting(100)
                         End Try
                     End While
                 End If
@@ -447,6 +452,7 @@ Partial Public Class FormMain
             Return True
         Catch ex As Exception
             ' Any exception aborts the whole run with False and no message.
+            If sr IsNot Nothing Then sr.Close()
             Return False
         End Try
     End Function

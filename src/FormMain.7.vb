@@ -68,15 +68,63 @@ Partial Public Class FormMain
                     structLineText.startTime = lineTextString
                     Dim structText As String = everyCcTextFileStreamReader.ReadLine
                     ' An empty word line would give Right a length of -1, which throws, so it is
-                    ' replaced before the leading character is cut.
+                    ' taken as the prefix alone, an empty word, which is dropped as blank.
                     If structText.Length = 0 Then
-                        structText = vbNewLine
+                        structText = "w"
                     End If
                     structLineText.word = Microsoft.VisualBasic.Right(structText, structText.Length - 1)
                     structLineText.endTime = everyCcTextFileStreamReader.ReadLine
 
-                    ' At the end of a file, any pending words are written as that file's last
-                    ' line. The list is new for each file, so lines never run across files.
+                    ' A word joins the pending line only if the total length stays within the
+                    ' maximum and the word is not a comma, full stop, enumeration comma,
+                    ' semicolon or blank. With a maximum of 15 and 12 characters pending, a
+                    ' 4-character word gives 16 and closes the line.
+                    If (longArrayTextLong + structLineText.word.Length) <= Trim(tbxMaxTitleLeng.text) And Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "、" And Trim(structLineText.word) <> "、" And Trim(structLineText.word) <> "；" And Trim(structLineText.word) <> "；" And Trim(structLineText.word) <> vbNullString Then
+                        longArrayTextList.Add(structLineText)
+                        longArrayTextLong += structLineText.word.Length
+                    Else
+                        ' With nothing pending, as after two punctuation marks in a row or a
+                        ' lone word longer than the maximum, nothing is written and the word
+                        ' is not kept.
+                        If longArrayTextLong > 0 Then
+                            Dim longArrayTextAll As String = ""
+                            Dim theStruWord As struWord
+                            For li = 0 To longArrayTextList.Count - 1
+                                Dim lineStruWord As struWord = longArrayTextList(li)
+
+                                If li = 0 Then
+                                    theStruWord.startTime = lineStruWord.startTime
+                                End If
+                                longArrayTextAll = longArrayTextAll & lineStruWord.word
+                                If li = longArrayTextList.Count - 1 Then
+                                    theStruWord.endTime = lineStruWord.endTime
+                                    theStruWord.word = longArrayTextAll
+                                End If
+                            Next
+                            If struArr.Length = 1 Then
+                                If struArr(0).word = vbNullString Then
+                                    ReDim Preserve struArr(0)
+                                Else
+                                    ReDim Preserve struArr(struArr.Length)
+                                End If
+                            Else
+                                ReDim Preserve struArr(struArr.Length)
+                            End If
+                            struArr(struArr.Length - 1) = theStruWord
+                            longArrayTextList.Clear()
+                            longArrayTextLong = 0
+
+                            ' The word that closed the line starts the next one, unless it is
+                            ' punctuation or blank, which is dropped.
+                            If Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "、" And Trim(structLineText.word) <> "、" And Trim(structLineText.word) <> "；" And Trim(structLineText.word) <> "；" And Trim(structLineText.word) <> vbNullString Then
+                                longArrayTextList.Add(structLineText)
+                                longArrayTextLong = structLineText.word.Length
+                            End If
+                        End If
+                    End If
+                    ' At the end of a file, any pending words, the one just read included, are
+                    ' written as that file's last line. The list is new for each file, so lines
+                    ' never run across files.
                     If everyCcTextFileStreamReader.EndOfStream = True And longArrayTextLong > 0 Then
                         Dim longArrayTextAll As String = ""
                         Dim theStruWord As struWord
@@ -106,70 +154,25 @@ Partial Public Class FormMain
                             ReDim Preserve struArr(struArr.Length)
                         End If
                         struArr(struArr.Length - 1) = theStruWord
-                    Else
-                        ' A word joins the pending line only if the total length stays within the
-                        ' maximum and the word is not a comma, full stop, enumeration comma,
-                        ' semicolon or blank. With a maximum of 15 and 12 characters pending, a
-                        ' 4-character word gives 16 and closes the line.
-                        If (longArrayTextLong + structLineText.word.Length) <= Trim(tbxMaxTitleLeng.text) And Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "、" And Trim(structLineText.word) <> "、" And Trim(structLineText.word) <> "；" And Trim(structLineText.word) <> "；" And Trim(structLineText.word) <> vbNullString Then
-                            longArrayTextList.Add(structLineText)
-                            longArrayTextLong += structLineText.word.Length
-                        Else
-                            ' With nothing pending, as after two punctuation marks in a row or a
-                            ' lone word longer than the maximum, nothing is written and the word
-                            ' is not kept.
-                            If longArrayTextLong > 0 Then
-                                Dim longArrayTextAll As String = ""
-                                Dim theStruWord As struWord
-                                For li = 0 To longArrayTextList.Count - 1
-                                    Dim lineStruWord As struWord = longArrayTextList(li)
-
-                                    If li = 0 Then
-                                        theStruWord.startTime = lineStruWord.startTime
-                                    End If
-                                    longArrayTextAll = longArrayTextAll & lineStruWord.word
-                                    If li = longArrayTextList.Count - 1 Then
-                                        theStruWord.endTime = lineStruWord.endTime
-                                        theStruWord.word = longArrayTextAll
-                                    End If
-                                Next
-                                If struArr.Length = 1 Then
-                                    If struArr(0).word = vbNullString Then
-                                        ReDim Preserve struArr(0)
-                                    Else
-                                        ReDim Preserve struArr(struArr.Length)
-                                    End If
-                                Else
-                                    ReDim Preserve struArr(struArr.Length)
-                                End If
-                                struArr(struArr.Length - 1) = theStruWord
-                                longArrayTextList.Clear()
-                                longArrayTextLong = 0
-
-                                ' The word that closed the line starts the next one, unless it is
-                                ' punctuation or blank, which is dropped.
-                                If Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "," And Trim(structLineText.word) <> "，" And Trim(structLineText.word) <> "。" And Trim(structLineText.word) <> "、" And Trim(structLineText.word) <> "、" And Trim(structLineText.word) <> "；" And Trim(structLineText.word) <> "；" And Trim(structLineText.word) <> vbNullString Then
-                                    longArrayTextList.Add(structLineText)
-                                    longArrayTextLong = structLineText.word.Length
-                                End If
-                            End If
-                        End If
                     End If
                 End While
             Next
 
-            ' Old title, timing and .teps files are removed before writing. Each delete is retried
-            ' with no limit until it succeeds, so a file held open elsewhere keeps this loop
-            ' running.
-            Dim failesArr() As String = Directory.GetFiles(Trim(tbxTitleFolder.Text), "*.TT")
+            ' Old title files of the chosen format, timing and .teps files are removed before
+            ' writing. Each delete is tried up to 10 times, 0.1 s apart; a file held open
+            ' elsewhere is left.
+            Dim failesArr() As String = Directory.GetFiles(Trim(tbxTitleFolder.Text), If(rdbEdSc.Checked, "*.Sc", "*.TT"))
             For _currentIndex = 0 To failesArr.Length - 1
                 If IO.File.Exists(failesArr(_currentIndex)) = True Then
                     Dim delNumber As Boolean = False
-                    While delNumber = False
+                    Dim theTries As Integer = 0
+                    While delNumber = False And theTries < 10
                         Try
                             IO.File.Delete(failesArr(_currentIndex))
                             delNumber = True
                         Catch ex As Exception
+                            theTries += 1
+                            fl_Time.Waiting(100)
                         End Try
                     End While
                 End If
@@ -178,11 +181,14 @@ Partial Public Class FormMain
             For _currentIndex = 0 To failesArr.Length - 1
                 If IO.File.Exists(failesArr(_currentIndex)) = True Then
                     Dim delNumber As Boolean = False
-                    While delNumber = False
+                    Dim theTries As Integer = 0
+                    While delNumber = False And theTries < 10
                         Try
                             IO.File.Delete(failesArr(_currentIndex))
                             delNumber = True
                         Catch ex As Exception
+                            theTries += 1
+                            fl_Time.Waiting(100)
                         End Try
                     End While
                 End If
@@ -191,11 +197,14 @@ Partial Public Class FormMain
             For _currentIndex = 0 To failesArr.Length - 1
                 If IO.File.Exists(failesArr(_currentIndex)) = True Then
                     Dim delNumber As Boolean = False
-                    While delNumber = False
+                    Dim theTries As Integer = 0
+                    While delNumber = False And theTries < 10
                         Try
                             IO.File.Delete(failesArr(_currentIndex))
                             delNumber = True
                         Catch ex As Exception
+                            theTries += 1
+                            fl_Time.Waiting(100)
                         End Try
                     End While
 

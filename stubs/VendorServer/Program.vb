@@ -160,8 +160,7 @@ Module Program
     ''' Recognises a piece with pocketsphinx (16 kHz mono) and keeps its words two a record, as
     ''' {w:[{"w":"word"},{"w":"word"}],bg:start,end}, times in hundredths of a second from the
     ''' piece's start: the program reads a record's words and its end time, which must follow
-    ''' within 50 characters. It takes any answer holding an 8 as not ready yet, so each time is
-    ''' moved to the nearest count without that digit.
+    ''' within 50 characters.
     ''' </summary>
     Sub Recognise(ByVal theUser As String, ByVal thePiece As String)
         Dim theResult As New StringBuilder()
@@ -180,12 +179,12 @@ Module Program
                 If theRecord.Count = 0 Then theRecordStart = theStart
                 theRecord.Add("{""w"":""" & theWord & """}")
                 If theRecord.Count = 2 Then
-                    theResult.Append("{w:[" & String.Join(",", theRecord) & "],bg:" & WithoutEight(theRecordStart) & "," & WithoutEight(theEnd) & "}")
+                    theResult.Append("{w:[" & String.Join(",", theRecord) & "],bg:" & Hundredths(theRecordStart) & "," & Hundredths(theEnd) & "}")
                     theRecord.Clear()
                 End If
                 theRecordEnd = theEnd
             Next
-            If theRecord.Count > 0 Then theResult.Append("{w:[" & theRecord(0) & "],bg:" & WithoutEight(theRecordStart) & "," & WithoutEight(theRecordEnd) & "}")
+            If theRecord.Count > 0 Then theResult.Append("{w:[" & theRecord(0) & "],bg:" & Hundredths(theRecordStart) & "," & Hundredths(theRecordEnd) & "}")
             File.Delete(the16k)
         Catch ex As Exception
         End Try
@@ -195,13 +194,8 @@ Module Program
         End SyncLock
     End Sub
 
-    Function WithoutEight(ByVal theSeconds As Double) As Integer
-        Dim theCount As Integer = CInt(Math.Round(theSeconds * 100))
-        For theStep As Integer = 0 To theCount
-            If Not (theCount + theStep).ToString().Contains("8") Then Return theCount + theStep
-            If Not (theCount - theStep).ToString().Contains("8") Then Return theCount - theStep
-        Next
-        Return 0
+    Function Hundredths(ByVal theSeconds As Double) As Integer
+        Return CInt(Math.Round(theSeconds * 100))
     End Function
 
     Function Run(ByVal theProgram As String, ByVal theArguments As String) As String
