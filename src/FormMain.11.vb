@@ -7,8 +7,8 @@ Partial Public Class FormMain
     ''' <summary>
     ''' Builds one track file from the caption snippets in the title folder. The checked radio
     ''' button picks the branch, and the checked mode picks which source path the output is
-    ''' named after and saved beside. Any exception skips all remaining steps without a message,
-    ''' so the state fields at the end are set only after a full run.
+    ''' named after and saved beside. Any exception skips all remaining steps with a message, so
+    ''' the state fields at the end are set only after a full run.
     ''' </summary>
     Private Sub TitleToTrack2()
         Try
@@ -26,6 +26,7 @@ Partial Public Class FormMain
                 '模板SRT多行字幕
                 Dim sr As New StreamReader(Application.StartupPath & StringTable.StringTable.KX0HrYNeb(9114))
                 Dim rt As String = sr.ReadToEnd
+                sr.Close()
                 '首先写入字号
                 rt = Replace(rt, StringTable.StringTable.KX0HrYNeb(9160), StringTable.StringTable.KX0HrYNeb(9210) & Trim(tbxRate.Text) & StringTable.StringTable.KX0HrYNeb(9234))
                 Dim total As String = ""
@@ -68,6 +69,7 @@ Partial Public Class FormMain
                     ' and ends the whole method.
                     Dim st As Single = srs.ReadLine
                     Dim ed As Single = srs.ReadLine
+                    srs.Close()
                     Dim tth As String = Trim(tbxTitleFolder.Text) & StringTable.StringTable.KX0HrYNeb(2518) & i & StringTable.StringTable.KX0HrYNeb(8044)
                     Dim mnotxt As String = StringTable.StringTable.KX0HrYNeb(9944) & fl_String.GetBetween(total, StringTable.StringTable.KX0HrYNeb(9944), StringTable.StringTable.KX0HrYNeb(9974)) & StringTable.StringTable.KX0HrYNeb(9974) '主要查找数字，用它连续就完成查找了
                     If i > 0 Then
@@ -129,6 +131,7 @@ Partial Public Class FormMain
                 '模板SRT单行字幕
                 Dim sr As New StreamReader(Application.StartupPath & StringTable.StringTable.KX0HrYNeb(10400))
                 Dim rt As String = sr.ReadToEnd
+                sr.Close()
                 '首先写入字号
                 rt = Replace(rt, StringTable.StringTable.KX0HrYNeb(9160), StringTable.StringTable.KX0HrYNeb(9210) & Trim(tbxRate.Text) & StringTable.StringTable.KX0HrYNeb(9234))
                 Dim total As String = ""
@@ -160,6 +163,7 @@ Partial Public Class FormMain
                     Dim srs As New StreamReader(Trim(tbxTitleFolder.Text) & StringTable.StringTable.KX0HrYNeb(2518) & i & StringTable.StringTable.KX0HrYNeb(8058))
                     Dim st As Single = srs.ReadLine
                     Dim ed As Single = srs.ReadLine
+                    srs.Close()
                     Dim tth As String = Trim(tbxTitleFolder.Text) & StringTable.StringTable.KX0HrYNeb(2518) & i & StringTable.StringTable.KX0HrYNeb(8032)
                     Dim mnotxt As String = StringTable.StringTable.KX0HrYNeb(9944) & fl_String.GetBetween(total, StringTable.StringTable.KX0HrYNeb(9944), StringTable.StringTable.KX0HrYNeb(9974)) & StringTable.StringTable.KX0HrYNeb(9974) '主要查找数字，用它连续就完成查找了
                     If i > 0 Then
@@ -213,6 +217,7 @@ Partial Public Class FormMain
                 '模板SRT描边
                 Dim sr As New StreamReader(Application.StartupPath & StringTable.StringTable.KX0HrYNeb(11098))
                 Dim rt As String = sr.ReadToEnd
+                sr.Close()
                 '首先写入字号
                 rt = Replace(rt, StringTable.StringTable.KX0HrYNeb(9160), StringTable.StringTable.KX0HrYNeb(9210) & Trim(tbxRate.Text) & StringTable.StringTable.KX0HrYNeb(9234))
                 ' Width and height are inserted as typed, with only surrounding spaces
@@ -231,11 +236,13 @@ Partial Public Class FormMain
                     Dim srs As New StreamReader(Trim(tbxTitleFolder.Text) & StringTable.StringTable.KX0HrYNeb(2518) & i & StringTable.StringTable.KX0HrYNeb(8058))
                     Dim st As Single = srs.ReadLine
                     Dim ed As Single = srs.ReadLine
+                    srs.Close()
                     '临时用于调整字幕 - 查找字幕 for  i loop
                     srs = New StreamReader(Trim(tbxTitleFolder.Text) & StringTable.StringTable.KX0HrYNeb(2518) & i & StringTable.StringTable.KX0HrYNeb(8044))
                     ' The caption text is taken from between two markers inside each snippet
                     ' file.
                     Dim rd As String = srs.ReadToEnd
+                    srs.Close()
                     Dim titletxt As String = fl_String.GetBetween(rd, StringTable.StringTable.KX0HrYNeb(8694), StringTable.StringTable.KX0HrYNeb(8718))
                     '替换PR译后字幕，写入SRT坐标轨道
                     '假设title文件在此夹内，正确的话，应该写绝对路径！
@@ -278,10 +285,12 @@ Partial Public Class FormMain
                     Dim srs As New StreamReader(Trim(tbxTitleFolder.Text) & StringTable.StringTable.KX0HrYNeb(2518) & i & StringTable.StringTable.KX0HrYNeb(8058))
                     Dim st As Single = srs.ReadLine
                     Dim ed As Single = srs.ReadLine
+                    srs.Close()
                     '临时用于调整字幕 - 查找字幕 for  i loop
                     Dim tts As String = Trim(tbxTitleFolder.Text) & StringTable.StringTable.KX0HrYNeb(2518) & i & StringTable.StringTable.KX0HrYNeb(8044)
                     srs = New StreamReader(tts)
                     Dim rd As String = srs.ReadToEnd
+                    srs.Close()
                     Dim titletxt As String = fl_String.GetBetween(rd, StringTable.StringTable.KX0HrYNeb(8694), StringTable.StringTable.KX0HrYNeb(8718))
                     '替换PR译后字幕，写入SRT坐标轨道
                     Dim h As Integer = CInt(Int(st / 3600))
@@ -293,14 +302,14 @@ Partial Public Class FormMain
                     '毫秒的转换出错，修改
                     Dim ms As Single = st - h * 3600 - m * 60
                     ' The fraction is converted implicitly to Integer, so Single precision can
-                    ' shift the millisecond field by one.
-                    Dim ms2 As Integer = (ms - Int(ms)) * 1000
-                    Dim ms1 As String = CStr(ms2)
+                    ' shift the millisecond field by one; a fraction that rounds to 1000 keeps 999.
+                    Dim ms2 As Integer = Math.Min(CInt((ms - Int(ms)) * 1000), 999)
+                    Dim ms1 As String = ms2.ToString("000")
                     Dim s As Integer = CInt(Int(ms))
                     Dim s2 As String = CStr(s)
                     If s < 10 Then s2 = StringTable.StringTable.KX0HrYNeb(3940) & s2
                     ' The hour, minute and second fields each get a prefix when below 10. The
-                    ' millisecond field gets none.
+                    ' millisecond field always has three digits.
                     Dim starttime As String = s1 & StringTable.StringTable.KX0HrYNeb(7654) & m1 & StringTable.StringTable.KX0HrYNeb(7654) & s2 & StringTable.StringTable.KX0HrYNeb(5950) & ms1 '逗号是后面固定的，长度也是，所以无所谓
                     'ESCAPE EXCEPTION FOR PAD.
                     If InStr(starttime, StringTable.StringTable.KX0HrYNeb(5950), CompareMethod.Binary) = 0 Then
@@ -352,7 +361,7 @@ Partial Public Class FormMain
 
             Else
                 ' The branch is reached only when no output was written. It shows a message in
-                ' the chosen UI language and clears goOnOff.
+                ' the chosen UI language, clears goOnOff and ends the step.
                 If (rdbPrSc.Checked = True Or rdbEdSc.Checked = True) And System.IO.File.Exists(Trim(tbxTempleteTitleFile.Text)) = False Then
 
                     If cbxUILanguage.Checked = True Then
@@ -362,6 +371,7 @@ Partial Public Class FormMain
                     End If
 
                     goOnOff = False
+                    Exit Sub
                 ElseIf rdbPrSc.Checked = True AndAlso Strings.Right(Trim(tbxTempleteTitleFile.Text), 4) = StringTable.StringTable.KX0HrYNeb(8032) Then
 
                     If cbxUILanguage.Checked = True Then
@@ -371,6 +381,7 @@ Partial Public Class FormMain
                     End If
 
                     goOnOff = False
+                    Exit Sub
                 ElseIf rdbEdSc.Checked = True AndAlso Strings.Right(Trim(tbxTempleteTitleFile.Text), 5) = StringTable.StringTable.KX0HrYNeb(8044) Then
 
                     If cbxUILanguage.Checked = True Then
@@ -380,6 +391,7 @@ Partial Public Class FormMain
                     End If
 
                     goOnOff = False
+                    Exit Sub
                 End If
             End If
 
@@ -417,7 +429,11 @@ Partial Public Class FormMain
             theProcessStep = StringTable.StringTable.KX0HrYNeb(12350)
 
         Catch ex As Exception
-
+            If cbxUILanguage.Checked = True Then
+                MsgBox("Creating the track file failed: " & ex.Message, MsgBoxStyle.OkOnly)
+            Else
+                MsgBox("生成轨道文件出错：" & ex.Message, MsgBoxStyle.OkOnly)
+            End If
         End Try
     End Sub
 

@@ -11,8 +11,8 @@ Partial Public Class FormMain
     ''' </summary>
     Private Sub LB_DragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs)
         Try
-            ' If the drop carries no file list, the loop throws, and the empty Catch below ends
-            ' the whole drop silently.
+            ' If the drop carries no file list, the loop throws, and the Catch below ends the
+            ' whole drop with a message.
             For Each file As String In e.Data.GetData(DataFormats.FileDrop) '这里是取得拖入的文件名
                 If sender.Name = "tbxWav" Then
                     ' Case-insensitive test on the last four characters only.
@@ -74,12 +74,12 @@ Partial Public Class FormMain
                         End If
                     End If
                 ElseIf sender.Name = "tbxSrt" Then
-                    If LCase(Strings.Right(file, 4)) = ".srt" Or LCase(Strings.Right(file, 4)) = ".soc" Then
+                    If LCase(Strings.Right(file, 4)) = ".srt" Or LCase(Strings.Right(file, 4)) = ".soc" Or LCase(Strings.Right(file, 5)) = ".soct" Then
                         sender.text = ""
                         sender.text = file
                         Open_CreateSrtProj(file)
                         '-----重置标题集 UI
-                        If Strings.Right(file, 5) = ".soct" Then
+                        If LCase(Strings.Right(file, 5)) = ".soct" Then
                             rdbPrSc.Checked = True
                             tbxTempleteTitleFile.Text = file
                             ' The whole file is read and the reader is closed before the size tags
@@ -90,7 +90,7 @@ Partial Public Class FormMain
                             theTempTextSWR.Dispose()
                             tbxWidth.Text = fl_String.GetBetween(theTempTextSTR, "<Width>", "</Width>")
                             tbxHeight.Text = fl_String.GetBetween(theTempTextSTR, "<Height>", "</Height>")
-                        ElseIf Strings.Right(file, 4) = ".srt" Then
+                        ElseIf LCase(Strings.Right(file, 4)) = ".srt" Then
                             rdbEdSc.Checked = True
                             tbxTempleteTitleFile.Text = file
                             Dim theTempTextSWR As New StreamReader(tbxTempleteTitleFile.Text)
@@ -113,7 +113,12 @@ Partial Public Class FormMain
 
             Next
         Catch ex As Exception
-
+            theRefChangWatching = True
+            If cbxUILanguage.Checked = True Then
+                MsgBox("Dropped file could not be opened: " & ex.Message, vbOKOnly, "设置信息")
+            Else
+                MsgBox("拖入的文件无法打开：" & ex.Message, vbOKOnly, "设置信息")
+            End If
         End Try
     End Sub
 
@@ -218,8 +223,8 @@ Partial Public Class FormMain
         If openFileDialog1.FileName <> "" Then
             tbxTempleteTitleFile.Text = openFileDialog1.FileName '关键在这句
         End If
-        ' Runs even when the dialog was cancelled, as long as the box already held text.
-        If tbxTempleteTitleFile.Text <> "" Then
+        ' Runs only when a file was chosen; a cancelled dialog leaves the box as it was.
+        If openFileDialog1.FileName <> "" Then
 
             ' Replace strips the file-name text, leaving the folder path, and "Subtitles" is
             ' appended to it.
@@ -259,8 +264,8 @@ Partial Public Class FormMain
     End Sub
     Private Sub btnWav_Click(sender As Object, e As EventArgs) Handles btnWav.Click
         Try
-            ' Cleared even when the dialog is cancelled. It is restored below unless something
-            ' throws first.
+            ' Cleared even when the dialog is cancelled. It is restored below, also when
+            ' something throws.
             theRefChangWatching = False
             Dim openFileDialog1 As New OpenFileDialog()
             openFileDialog1.Filter = "Audio files (*.wav , *.mp3)|*.wav;*.mp3"
@@ -274,7 +279,12 @@ Partial Public Class FormMain
             End If
             theRefChangWatching = True
         Catch ex As Exception
-
+            theRefChangWatching = True
+            If cbxUILanguage.Checked = True Then
+                MsgBox("The audio project could not be opened: " & ex.Message, vbOKOnly, "设置信息")
+            Else
+                MsgBox("音频项目无法打开：" & ex.Message, vbOKOnly, "设置信息")
+            End If
         End Try
 
 

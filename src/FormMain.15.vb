@@ -161,8 +161,8 @@ Partial Public Class FormMain
                         Else
                             goOnOff = True
                         End If
+                        cbxReRecognite.Checked = False
                     End If
-                    cbxReRecognite.Checked = False
                 ElseIf cbxMode_Srt.Checked Then
                     If File.Exists(Trim(tbxSrt.Text)) = False Then
                         If cbxUILanguage.Checked Then

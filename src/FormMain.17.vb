@@ -460,7 +460,7 @@ Partial Public Class FormMain
         ' A cancelled dialog leaves FileName empty, so the text box keeps its value while progress
         ' is still reset.
         OFD1.ShowDialog()
-        If Strings.Right(OFD1.FileName, 5) = ".power" Then
+        If Strings.Right(OFD1.FileName, 6) = ".power" Or Strings.Right(OFD1.FileName, 4) = ".pop" Then
             tbxTempleteTitleFile.Text = OFD1.FileName
         Else
             If Strings.Right(OFD1.FileName, 4) = ".bmp" Then tbxTempleteTitleFile.Text = OFD1.FileName

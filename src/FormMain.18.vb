@@ -43,10 +43,10 @@ Partial Public Class FormMain
         theDlg.Filter = "模板文件(*.ept;*.et)|*.ept;*.et"
         theDlg.ShowDialog()
         '否则取消
-        If Microsoft.VisualBasic.Right(theDlg.FileName, 5) = ".ept" Then
+        If Microsoft.VisualBasic.Right(theDlg.FileName, 4) = ".ept" Then
             tbxTempleteTitleFile.Text = theDlg.FileName
         Else
-            If Microsoft.VisualBasic.Right(theDlg.FileName, 4) = ".et" Then
+            If Microsoft.VisualBasic.Right(theDlg.FileName, 3) = ".et" Then
                 tbxTempleteTitleFile.Text = theDlg.FileName
             End If
         End If

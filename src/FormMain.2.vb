@@ -331,14 +331,15 @@ Partial Public Class FormMain
                 Else
                     'There are two case. first is process half of the PICE, Secord one, it is the last pice.
                     Try
-                        ' Errors on the final piece are swallowed, so the end marker and the
-                        ' success path below still run.
+                        ' An error on the final piece fails the whole split, through the outer
+                        ' Catch, before the end marker is written.
                         SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & ".proj\step1\" & CStr(thePiceNum) & ".txt", goOnActionTrack, True)
                         SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & ".proj\step1\" & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
                         Dim writerR As New StreamWriter(tbxWav.Text & ".proj\step1\" & CStr(thePiceNum) & ".theUsedTime")
                         writerR.Write(theStartDot)
                         writerR.Close()
                     Catch ex As Exception
+                        Throw
                     End Try
                 End If
 
@@ -381,6 +382,8 @@ Partial Public Class FormMain
             Return True
 
         Catch ex As Exception
+            ' State 2 also ends ShowSplit's loop after a failed split.
+            theTd_SplitAudioToPice_State = 2
             Return False
         End Try
 

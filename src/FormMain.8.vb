@@ -16,7 +16,7 @@ Partial Public Class FormMain
     ''' Writes one title file and one time file per subtitle caption, then records the next step.
     ''' </summary>
     Private Sub TextToTitle3()
-
+        Dim sr As StreamReader = Nothing
         Try
 
             If cbxUILanguage.Checked Then
@@ -44,7 +44,7 @@ Partial Public Class FormMain
             Dim filePaths As String() = Directory.GetFiles(tbxTitleFolder.Text)
             If filePaths.Length > 0 Then
                 Dim tbxTitleFolder_NoAutoV3_Title As String
-                tbxTitleFolder_NoAutoV3_Title = Replace(tbxTitleFolder.Text, getFileName_From_TotalPath(tbxTitleFolder.Text, "\"), "") + "_AutoV3_TITLE"
+                tbxTitleFolder_NoAutoV3_Title = Strings.Left(tbxTitleFolder.Text.TrimEnd("\"c, "/"c), tbxTitleFolder.Text.TrimEnd("\"c, "/"c).Length - getFileName_From_TotalPath(tbxTitleFolder.Text, "\").Length) + "_AutoV3_TITLE"
                 Dim j As Integer = 1
                 Dim tbxTitleFolderBackup As String = ""
 
@@ -77,7 +77,7 @@ Partial Public Class FormMain
 
             Dim encBig5 As System.Text.Encoding = System.Text.Encoding.GetEncoding(sCharSet)
 
-            Dim sr As New StreamReader(Trim(tbxSrt.Text), encBig5)
+            sr = New StreamReader(Trim(tbxSrt.Text), encBig5)
             i = 0
 
             ' Counts captions by reading four lines per block, matching the four reads per caption
@@ -137,7 +137,12 @@ Partial Public Class FormMain
                 sTimeEnd_Raw = sTimeEnd
 
                 Dim sTitle As String = Trim(sr.ReadLine())
-                sr.ReadLine()
+                ' A caption of more lines runs on to the blank line that ends its block.
+                Dim sLine As String = sr.ReadLine()
+                While sLine <> ""
+                    sTitle = sTitle & vbLf & Trim(sLine)
+                    sLine = sr.ReadLine()
+                End While
 
                 ' File names use the zero-based caption index. The time file always gets the
                 ' -EdSc.TITLE.Time name, whichever title name is chosen.
@@ -195,7 +200,12 @@ Partial Public Class FormMain
 
             saveProj()
         Catch ex As Exception
-
+            If sr IsNot Nothing Then sr.Close()
+            If cbxUILanguage.Checked Then
+                MsgBox("Subtitle File Error: " & ex.Message, MsgBoxStyle.OkOnly, "Warning !")
+            Else
+                MsgBox("SRT 文件处理出错: " & ex.Message, MsgBoxStyle.OkOnly, "Warning !")
+            End If
         End Try
     End Sub
 

@@ -6,8 +6,7 @@ Partial Public Class FormMain
 
 	''' <summary>
 	''' Converts the chosen text file into numbered title files plus .stimeconfig timing files. Any
-	''' exception is swallowed, so a failure simply ends the run with the progress bar left where it
-	''' was.
+	''' exception ends the run with a message, the progress bar left where it was.
 	''' </summary>
 	Private Sub TextToTitle()
 		Try
@@ -89,7 +88,7 @@ Partial Public Class FormMain
 
 			Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(strDetect)
 			'获取字符串
-			Dim sr2 As New System.IO.StreamReader(tbxTextHand.Text, enc)
+			Dim sr2 As New System.IO.StreamReader(Trim(tbxTextHand.Text), enc)
 			Dim theTextString As String
 			theTextString = sr2.ReadToEnd()
 			sr2.Close()
@@ -149,7 +148,7 @@ Partial Public Class FormMain
 					Next
 					Do While True
 						Dim intLen0 As Integer = arySt0(intI).ToString.Length
-						arySt0(intI) = Replace(arySt0(intI), ChrW(9), Chr(9))
+						arySt0(intI) = Replace(arySt0(intI), Chr(9) & Chr(9), Chr(9))
 						Dim intLen1 As Integer = arySt0(intI).ToString.Length
 						If intLen0 = intLen1 Then Exit Do
 					Loop
@@ -197,13 +196,13 @@ Partial Public Class FormMain
 			For intI = 0 To arySt0.Count - 1
 				If Trim(arySt0(intI)) <> "" Then
 					' Binary, global replace: every copy of the template's Column entry receives
-					' this title's text.
-					Dim theTempletex As String = Replace(theTemplete, """Column"": """ & theTemp_Column & """", """Column"": """ & arySt0(intI).ToString & """", 1, -1, CompareMethod.Binary)
+					' this title's text, escaped as a JSON string.
+					Dim theTempletex As String = Replace(theTemplete, """Column"": """ & theTemp_Column & """", """Column"": " & Newtonsoft.Json.JsonConvert.ToString(arySt0(intI).ToString), 1, -1, CompareMethod.Binary)
 					' tit_start becomes a bare number equal to the title length plus one, e.g. a
 					' 6-character title gives 7.
 					theTempletex = Replace(theTempletex, """tit_start"": """ & theTemp_tit & """,", """" & "Tit_start" & Chr(34) & ": " & (Len(arySt0(intI)) + 1).ToString & ",", 1, -1, CompareMethod.Binary)
 
-					Dim theTitleJson As String = tbxTitleFolder.Text & "\" & intI & ".json"
+					Dim theTitleJson As String = tbxTitleFolder.Text & "\" & intTotalCount & ".json"
 					Dim sw As StreamWriter = New StreamWriter(theTitleJson, False, System.Text.Encoding.Unicode)
 					sw.Write(theTempletex)
 					sw.Close()
@@ -266,12 +265,12 @@ Partial Public Class FormMain
 				If rdbEdSc.Checked = True Then
 					sr = New System.IO.StreamReader(Trim(tbxTitleFolder.Text) & "\" & i & ".estamateconfig")
 					theTemplete = sr.ReadToEnd()
-					theBody = fl_String.GetBetween(theTemplete, """Column"": """, """")
+					theBody = Newtonsoft.Json.JsonConvert.DeserializeObject(Of String)(System.Text.RegularExpressions.Regex.Match(theTemplete, """Column"": (""(\\.|[^""\\])*"")").Groups(1).Value)
 					sr.Close()
 				Else
 					sr = New System.IO.StreamReader(Trim(tbxTitleFolder.Text) & "\" & i & ".json")
 					theTemplete = sr.ReadToEnd()
-					theBody = fl_String.GetBetween(theTemplete, """Column"": """, """")
+					theBody = Newtonsoft.Json.JsonConvert.DeserializeObject(Of String)(System.Text.RegularExpressions.Regex.Match(theTemplete, """Column"": (""(\\.|[^""\\])*"")").Groups(1).Value)
 					sr.Close()
 				End If
 
@@ -305,6 +304,11 @@ Partial Public Class FormMain
 			theProcessStep = ("Text To Title")
 			saveProj()
 		Catch ex As Exception
+			If cbxUILanguage.Checked = True Then
+				MsgBox("Converting text to title failed: " & ex.Message, , "Abort")
+			Else
+				MsgBox("转换文字到标题出错：" & ex.Message, , "Abort")
+			End If
 		End Try
 	End Sub
 

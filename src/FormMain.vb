@@ -62,6 +62,6 @@ Partial Public Class FormMain
     ''' Win32 call. The returned Short is negative while the key is held down, because that state
     ''' sits in the high bit. Its low bit is set while a toggle key such as Caps Lock is on.
     ''' </summary>
-    Public Declare Function GetKeyState Lib "user32" (ByVal nVirtKey As Long) As Short
+    Public Declare Function GetKeyState Lib "user32" (ByVal nVirtKey As Integer) As Short
 
 End Class

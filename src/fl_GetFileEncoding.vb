@@ -105,7 +105,8 @@ Module fl_GetFileEncoding
                 Case 6 '1111110x 保留舍弃符号bit，剩余31bit
                     value = (value And &H7FFFFFFF)
             End Select
-            UTFToUnicode = UTFToUnicode & ChrW(value) '添加到输出结果
+            ' ConvertFromUtf32 gives a surrogate pair for a character above FFFFh, which ChrW cannot take.
+            UTFToUnicode = UTFToUnicode & Char.ConvertFromUtf32(value) '添加到输出结果
         Next index
     End Function
 

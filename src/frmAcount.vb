@@ -145,7 +145,12 @@ Public Class frmAcount
                 End If
                 theyundolKey = True
             Catch ex As Exception
-                theyundolKey = False
+                If FormMain.cbxUILanguage.Checked Then
+                    MsgBox("Login failed: " & ex.Message)
+                Else
+                    MsgBox("登录失败：" & ex.Message)
+                End If
+                theyundolKey = True
             End Try
         Loop While (theyundolKey = False)
     End Sub

@@ -32,7 +32,8 @@ Public Class frmPickWinRecShow
         theResFrm.Location = Me.Location
         theResFrm.Width = Me.Width
         theResFrm.Height = Me.Height
-        theResFrm.Hide()
+        ' The overlay stays up while this frame is visible, so clicks are still reported.
+        If Not Me.Visible Then theResFrm.Hide()
 
     End Sub
 

@@ -25,8 +25,10 @@ Public Class frmWordShow
 
                 Dim IsPageOK As Boolean = False
                 ' The whole file is rewritten until one pass finishes without an exception, with a
-                ' wait between tries.
+                ' wait between tries; the tenth failure ends the save with a message.
+                Dim theTries As Integer = 0
                 Do While IsPageOK = False
+                    Dim ObjWriter As StreamWriter = Nothing
                     Try
                         ' Each entry is written as three lines: theTimes1, the word with the "w"
                         ' prefix, then theTimes2. Both time arrays must be at least as long as
@@ -34,7 +36,7 @@ Public Class frmWordShow
                         For Each theFile As String In Directory.GetFiles(Trim(FormMain.tbxWav.Text) & ".proj\step1", "*.txt_1")
                             File.Delete(theFile)
                         Next
-                        Dim ObjWriter = New StreamWriter(Trim(FormMain.tbxWav.Text) & ".proj\step1\0.txt_1")
+                        ObjWriter = New StreamWriter(Trim(FormMain.tbxWav.Text) & ".proj\step1\0.txt_1")
                         For A = 0 To FormMain.theWords.Length - 1
                             ObjWriter.WriteLine(FormMain.theTimes1(A))
                             ObjWriter.WriteLine("w" + FormMain.theWords(A))
@@ -48,6 +50,9 @@ Public Class frmWordShow
                         fl_Time.Waiting(1)
                         IsPageOK = True
                     Catch ex As Exception
+                        If ObjWriter IsNot Nothing Then ObjWriter.Close()
+                        theTries += 1
+                        If theTries = 10 Then Throw
                         fl_Time.Waiting(1)
                     End Try
                 Loop
@@ -69,7 +74,13 @@ Public Class frmWordShow
                 FormMain.btnTotalAI_Click(sender, e)
 
             Catch ex As Exception
-
+                ' The edits are kept, so a later Save tries again.
+                theWordChanged = True
+                If FormMain.cbxUILanguage.Checked Then
+                    MsgBox("The words could not be saved: " & ex.Message)
+                Else
+                    MsgBox("保存失败：" & ex.Message)
+                End If
             End Try
 
         End If

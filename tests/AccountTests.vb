@@ -72,7 +72,7 @@ Partial Module Tests
         Check(Messages.Any(Function(m) m.Contains("请输入有效的字幕（文本）文件")), "an empty run got no message")
         Check(VendorLog().Contains("POST AE4f5eG56b6b79Bl9Hb name="), "no report after the run")
         Forms.FormMain = Nothing
-        Check(VendorLog().Contains("GET logOut email="), "no log-out request when the window went")
+        Check(VendorLog().Contains("POST logOut email="), "no log-out request, its values in the body, when the window went")
     End Sub
 
 End Module
