@@ -7,8 +7,8 @@ Partial Public Class FormMain
     ''' <summary>
     ''' Builds one track file from the caption snippets in the title folder. The checked radio
     ''' button picks the branch, and the checked mode picks which source path the output is
-    ''' named after and saved beside. Any exception skips all remaining steps with a message, so
-    ''' the state fields at the end are set only after a full run.
+    ''' named after and saved beside. Any exception skips all remaining steps and is shown in the
+    ''' progress text, so the state fields at the end are set only after a full run.
     ''' </summary>
     Private Sub TitleToTrack2()
         Try
@@ -430,10 +430,12 @@ Partial Public Class FormMain
 
         Catch ex As Exception
             If cbxUILanguage.Checked = True Then
-                MsgBox("Creating the track file failed: " & ex.Message, MsgBoxStyle.OkOnly)
+                tbxProcessing.Text = "Creating the track file failed: " & ex.Message
             Else
-                MsgBox("生成轨道文件出错：" & ex.Message, MsgBoxStyle.OkOnly)
+                tbxProcessing.Text = "生成轨道文件出错：" & ex.Message
             End If
+            pgbProcessing.Value = 0
+            pgbProcessing_Value_Float = pgbProcessing.Value
         End Try
     End Sub
 

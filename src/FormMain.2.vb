@@ -296,8 +296,10 @@ Partial Public Class FormMain
                     Dim theBreak As Single = getMaxSplitTime(tbxWav.Text & ".proj\step2\" & CStr(thePiceNum) & ".wav", Application.StartupPath & "\broken.mp4", tbxWav.Text & ".proj\step2\")
                     Dim resulte As Boolean = False
                     ' Retries until the probe clip is deleted or is already gone. Exceptions from
-                    ' a locked file are swallowed and the delete is simply tried again.
-                    While resulte = False
+                    ' a locked file are swallowed and the delete is tried again, up to 10 times
+                    ' 0.1 s apart.
+                    Dim theTries As Integer = 0
+                    While resulte = False And theTries < 10
                         If IO.File.Exists(tbxWav.Text & ".proj\step2\" & CStr(thePiceNum) & ".wav") Then
 
                             Try
@@ -305,6 +307,8 @@ Partial Public Class FormMain
                                 resulte = True
 
                             Catch ex As Exception
+                                theTries += 1
+                                Waiting(100)
                             End Try
                         Else
                             resulte = True

@@ -20,16 +20,19 @@ Partial Public Class FormMain
 
         '记录刚开始转文字时进度条值为0，用于判断语音转文字失败后刷新显示
         pgbProcessing.Value = 0
-        ' Each delete is retried immediately, with no pause or limit, until it succeeds.
+        ' Each delete is tried up to 10 times, 0.1 s apart; a file that stays held is left.
         strA = Directory.GetFiles(Trim(tbxWav.Text) & theWavDir, "Wav?.wav")
         For Each theFile As String In strA
             If File.Exists(theFile) Then
                 Dim tDeleteSuccess As Boolean = False
-                While tDeleteSuccess = False
+                Dim theTries As Integer = 0
+                While tDeleteSuccess = False And theTries < 10
                     Try
                         File.Delete(theFile)
                         tDeleteSuccess = True
                     Catch ex As Exception
+                        theTries += 1
+                        Waiting(100)
                     End Try
                 End While
             End If

@@ -49,6 +49,9 @@ Partial Module Tests
                 Dim theTimes As String() = File.ReadAllLines(theTiming)
                 Check(CDbl(theTimes(0)) >= 0 And CDbl(theTimes(0)) < CDbl(theTimes(1)) And CDbl(theTimes(1)) <= theLength, theKind & ": times " & String.Join("-", theTimes) & " outside " & theLength)
             Next
+            ' The last title ends with the last word: no word at the end of the records is lost.
+            Dim theLastEnd As Double = theTimings.Max(Function(t) CDbl(File.ReadAllLines(t)(1)))
+            Check(Math.Abs(theLastEnd - CDbl(theWords.Last())) < 0.01, theKind & ": the last title ends at " & theLastEnd & ", the last word at " & theWords.Last())
             Dim theJoined As String = String.Concat(Words(theWords))
             Check(WaitFor(Function() File.Exists(theProj & "step1/talk" & theKind & ".txt")), theKind & ": no joined text")
             Check(File.ReadAllText(theProj & "step1/talk" & theKind & ".txt") = theJoined, theKind & ": the joined text is not the words")
@@ -95,6 +98,20 @@ Partial Module Tests
         File.WriteAllText(theFar, StrDup(400, "x"))
         RunAuto(ShowMainWindow(), theAudio, theFar)
         Check(Messages.Any(Function(m) m.Contains("请检查文本及相应的wav文件")), "a script far from the audio got no warning")
+    End Sub
+
+    ''' <summary>
+    ''' A minute and more of a steady tone has no quiet valley to split at: the first piece is cut
+    ''' at its base length, 36.67 s, and the rest becomes the last piece.
+    ''' </summary>
+    Sub MinuteOfAudioIsCutInPieces()
+        Dim theForm As FormMain = ShowMainWindow()
+        Dim theAudio As String = Path.Combine(NewFolder(), "tone.wav")
+        Process.Start("ffmpeg", "-y -loglevel error -f lavfi -i ""aevalsrc=sin(440*2*PI*t):d=70"" """ & theAudio & """").WaitForExit()
+        Dim theProj As String = RunAuto(theForm, theAudio)
+        Check(File.Exists(theProj & "step1/0.txt") And File.Exists(theProj & "step1/1.txt"), "the audio was not cut in two pieces")
+        Dim theFirst As Double = New FileInfo(theProj & "step1/0.txt").Length / 16000
+        Check(Math.Abs(theFirst - 36.67) < 0.1, "the first piece lasts " & theFirst & " s")
     End Sub
 
     Sub LongAudioIsRefused()

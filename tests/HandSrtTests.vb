@@ -20,7 +20,7 @@ Partial Module Tests
         For i As Integer = 0 To Directory.GetFiles(theFolder, "*.json").Length - 1
             Dim theJson As String = File.ReadAllText(Path.Combine(theFolder, i & ".json"))
             Dim theTimes As String() = File.ReadAllLines(Path.Combine(theFolder, i & ".stimeconfig"))
-            theTitles.Add(Between(theJson, """Column"": """, """") & "|" & Math.Round(CDbl(theTimes(0)), 2) & "|" & Math.Round(CDbl(theTimes(1)), 2))
+            theTitles.Add(Newtonsoft.Json.Linq.JObject.Parse(theJson)("Column").ToString() & "|" & Math.Round(CDbl(theTimes(0)), 2) & "|" & Math.Round(CDbl(theTimes(1)), 2))
         Next
         Return theTitles
     End Function
@@ -57,6 +57,9 @@ Partial Module Tests
         Check(theTotal(0).StartsWith("他说" & vbTab & "你好" & vbTab & "世界|"), "total: " & theTotal(0))
         Dim theNo As List(Of String) = RunHand(theLine, New Text.UTF8Encoding(False), Sub(f) f.cbxInst_No.PerformClick())
         Check(theNo(0).StartsWith(theLine & "|"), "no: " & theNo(0))
+        ' Straight quotes stay in the title, escaped in its JSON, and count in its time.
+        theNo = RunHand("他说""你好""世界", New Text.UTF8Encoding(False), Sub(f) f.cbxInst_No.PerformClick())
+        Check(theNo(0) = "他说""你好""世界|0.1|8.1", "quotes: " & theNo(0))
     End Sub
 
     Sub HandScriptCharsets()
@@ -76,21 +79,32 @@ Partial Module Tests
         theForm.tbxSrt.Text = Path.Combine(NewFolder(), "gone.srt")
         theForm.btnTotalAI.PerformClick()
         Check(Messages.Any(Function(m) m.Contains("请输入有效的字幕文件")), "a missing subtitle file got no message")
+        theForm.tbxSrt.Text = Path.Combine(NewFolder(), "bad.srt")
+        File.WriteAllText(theForm.tbxSrt.Text, "1" & vbCrLf & "no time here" & vbCrLf & "Hi" & vbCrLf & vbCrLf)
+        theForm.tbxTitleFolder.Text = NewFolder()
+        theForm.rdbPrSp.PerformClick()
+        theForm.btnTotalAI.PerformClick()
+        Check(Messages.Any(Function(m) m.Contains("SRT 文件处理出错")), "a subtitle file without times got no message")
     End Sub
 
     Sub SrtCaptionsBecomeTimingFiles()
         Dim theForm As FormMain = ShowMainWindow()
-        Dim theSrt As String = Path.Combine(NewFolder(), "talk.srt")
-        File.WriteAllText(theSrt, "1" & vbCrLf & "00:00:01,000 --> 00:00:02,500" & vbCrLf & "Hello" & vbCrLf & vbCrLf &
+        Dim theSrt As String = Path.Combine(NewFolder(), "talk.SRT")
+        File.WriteAllText(theSrt, "1" & vbCrLf & "00:00:01,000 --> 00:00:02,500" & vbCrLf & "Hello" & vbCrLf & "there" & vbCrLf & vbCrLf &
                                   "2" & vbCrLf & "01:02:03,450 --> 01:02:05,000" & vbCrLf & "World" & vbCrLf & vbCrLf)
         Drop(theForm.tbxSrt, theSrt)
         Check(theForm.cbxMode_Srt.Checked And theForm.tbxTitleFolder.Text = theSrt & "(pt)\TitleFolder\", "the dropped subtitle file has no project")
+        Check(theForm.rdbEdSc.Checked And theForm.tbxTempleteTitleFile.Text = theSrt, "the upper-case .SRT was not taken as the template")
         theForm.btnTotalAI.PerformClick()
         Dim theFolder As String = theForm.tbxTitleFolder.Text
         Check(File.ReadAllLines(Path.Combine(theFolder, "0-EdSc.TITLE.Time")).SequenceEqual({"1", "2.5"}), "caption 0 times")
         Check(File.ReadAllLines(Path.Combine(theFolder, "1-EdSc.TITLE.Time")).SequenceEqual({"3723.45", "3725"}), "01:02:03,450 is not 3723.45")
         theForm.btnTotalAI.PerformClick()
         Check(theForm.tbxTitleFolder.Text.EndsWith("_AutoV3_TITLE1") And File.Exists(Path.Combine(theForm.tbxTitleFolder.Text, "1-EdSc.TITLE.Time")), "a full title folder was written again")
+        Dim theSoct As String = Path.Combine(NewFolder(), "talk.soct")
+        File.WriteAllText(theSoct, "<Width>720</Width><Height>400</Height>")
+        Drop(theForm.tbxSrt, theSoct)
+        Check(theForm.rdbPrSc.Checked And theForm.tbxWidth.Text = "720" And theForm.tbxHeight.Text = "400", "the dropped .soct did not set its size")
     End Sub
 
 End Module

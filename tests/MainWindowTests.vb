@@ -46,6 +46,11 @@ Partial Module Tests
         Drop(theForm.tbxWav, Path.Combine(theFolder, "talk.doc"))
         Check(Messages.Any(Function(m) m.Contains("wav")), "a .doc on the audio box got no message")
         Check(theForm.tbxWav.Text = "", "a .doc was taken as audio")
+        Dim theHeld As String = Path.Combine(theFolder, "held.wav")
+        File.WriteAllBytes(theHeld, New Byte(99) {})
+        File.WriteAllText(theHeld & ".proj", "")
+        Drop(theForm.tbxWav, theHeld)
+        Check(Messages.Any(Function(m) m.Contains("拖入的文件无法打开")), "a drop whose project cannot be made got no message")
 
         Dim theWav As String = Path.Combine(theFolder, "talk.wav")
         File.WriteAllBytes(theWav, New Byte(99) {})
