@@ -1,12 +1,12 @@
 ''' <summary>
-''' File names GetAudioDales uses: the converter beside the exe, the waveform picture it draws
-''' (written and then read under the same name), the two marked copies and the CSV extension.
+''' File names of the converter beside the exe and of what GetAudioDales makes with it: the
+''' waveform picture it draws (written and then read under the same name), the two marked copies
+''' and the CSV extension.
 ''' </summary>
-Module LRS
-    Public Const Main_Form_FF_EXEFileName As String = "\broken.mp4"
-    Public Const FormMain_splitPic3SavedFileNameTKT As String = ".wave.png"
-    Public Const FormMain_splitPic4SavedFileNameTKT As String = ".wave.png"
-    Public Const FormMain_splitPic5SavedFileNameTKT As String = ".dales.png"
-    Public Const FormMain_splitPic6SavedFileNameTKT As String = ".peaks.png"
-    Public Const FormMain_csvExtFileNameTKT As String = "csv"
+Module ConverterFiles
+    Public Const ExeFileName As String = "\broken.mp4"
+    Public Const WavePictureExtension As String = ".wave.png"
+    Public Const DalesPictureExtension As String = ".dales.png"
+    Public Const PeaksPictureExtension As String = ".peaks.png"
+    Public Const CsvExtension As String = "csv"
 End Module

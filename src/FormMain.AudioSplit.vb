@@ -16,8 +16,6 @@ Partial Public Class FormMain
     ' The project folder's piece folder, where the split writes the pieces and PiceToText2 their
     ' words.
     Dim theWavDir As String = ".proj\step1\"
-    ' The converter beside the exe, as in SplitAudioToPice2.
-    Dim yyyyUCompoentPath As String = "\broken.mp4"
     ' Hidden strings of the message boxes; their text cannot be had, so they are declared empty.
     Dim faneal, ia, ja, l As String
 
@@ -193,7 +191,7 @@ Partial Public Class FormMain
     ''' exceed 7 before a run is refused. Every refusal or failed split sets goOnOff to False.
     ''' </summary>
     Private Sub SplitAudioToPice2()
-        Dim theAudioDruation As Single = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath & "\broken.mp4", tbxWav.Text)
+        Dim theAudioDruation As Single = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath & ConverterFiles.ExeFileName, tbxWav.Text)
         If lblVIP.Text <> "PtTestMode" Then
             If theAudioDruation > 105 Then
                 If cbxUILanguage.Checked = True Then
@@ -279,7 +277,7 @@ Partial Public Class FormMain
             Split_To_Pice.Start()
 
 
-            Dim Piceale_Audio_LongAll As Single = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath & "\broken.mp4", tbxWav.Text)
+            Dim Piceale_Audio_LongAll As Single = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath & ConverterFiles.ExeFileName, tbxWav.Text)
             While goOnActionTrack = False
                 'How about Theere is still remant is less than 1 minute
                 If Piceale_Audio_LongAll - theStartDot < 60 Then
@@ -289,11 +287,11 @@ Partial Public Class FormMain
 
                 If goOnActionTrack = False Then
 
-                    SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot + theAdj * 2, theAdj, tbxWav.Text & ".proj\step2\" & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
+                    SplitAudioWithFfmpeg(Application.StartupPath & ConverterFiles.ExeFileName, Trim(tbxWav.Text), theStartDot + theAdj * 2, theAdj, tbxWav.Text & ".proj\step2\" & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
                     splitMaxPiceLongInSec *= 0.3333333333333333
                     ' The value returned from the probe clip is added to the base length, so each
                     ' cut lands up to theBreak later than 36.67.
-                    Dim theBreak As Single = getMaxSplitTime(tbxWav.Text & ".proj\step2\" & CStr(thePiceNum) & ".wav", Application.StartupPath & "\broken.mp4", tbxWav.Text & ".proj\step2\")
+                    Dim theBreak As Single = getMaxSplitTime(tbxWav.Text & ".proj\step2\" & CStr(thePiceNum) & ".wav", Application.StartupPath & ConverterFiles.ExeFileName, tbxWav.Text & ".proj\step2\")
                     Dim resulte As Boolean = False
                     ' Retries until the probe clip is deleted or is already gone. Exceptions from
                     ' a locked file are swallowed and the delete is tried again, up to 10 times
@@ -317,10 +315,10 @@ Partial Public Class FormMain
 
                     ' The .txt and .wav for a piece use the same start and length and differ only
                     ' in the last argument.
-                    SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, theAdj * 2 + theBreak, Trim(tbxWav.Text) & ".proj\step1\" & CStr(thePiceNum) & ".txt", goOnActionTrack, True)
-                    SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, theAdj * 2 + theBreak, Trim(tbxWav.Text) & ".proj\step1\" & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
+                    SplitAudioWithFfmpeg(Application.StartupPath & ConverterFiles.ExeFileName, Trim(tbxWav.Text), theStartDot, theAdj * 2 + theBreak, Trim(tbxWav.Text) & theWavDir & CStr(thePiceNum) & ".txt", goOnActionTrack, True)
+                    SplitAudioWithFfmpeg(Application.StartupPath & ConverterFiles.ExeFileName, Trim(tbxWav.Text), theStartDot, theAdj * 2 + theBreak, Trim(tbxWav.Text) & theWavDir & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
                     ' The .theUsedTime file holds only the piece's start offset, written as text.
-                    Dim writerR As New StreamWriter(tbxWav.Text & ".proj\step1\" & CStr(thePiceNum) & ".theUsedTime")
+                    Dim writerR As New StreamWriter(tbxWav.Text & theWavDir & CStr(thePiceNum) & ".theUsedTime")
                     writerR.Write(theStartDot)
                     writerR.Close()
 
@@ -337,9 +335,9 @@ Partial Public Class FormMain
                     Try
                         ' An error on the final piece fails the whole split, through the outer
                         ' Catch, before the end marker is written.
-                        SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & ".proj\step1\" & CStr(thePiceNum) & ".txt", goOnActionTrack, True)
-                        SplitAudioWithFfmpeg(Application.StartupPath & "\broken.mp4", Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & ".proj\step1\" & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
-                        Dim writerR As New StreamWriter(tbxWav.Text & ".proj\step1\" & CStr(thePiceNum) & ".theUsedTime")
+                        SplitAudioWithFfmpeg(Application.StartupPath & ConverterFiles.ExeFileName, Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & theWavDir & CStr(thePiceNum) & ".txt", goOnActionTrack, True)
+                        SplitAudioWithFfmpeg(Application.StartupPath & ConverterFiles.ExeFileName, Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & theWavDir & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
+                        Dim writerR As New StreamWriter(tbxWav.Text & theWavDir & CStr(thePiceNum) & ".theUsedTime")
                         writerR.Write(theStartDot)
                         writerR.Close()
                     Catch ex As Exception
