@@ -55,7 +55,7 @@ Partial Public Class FormMain
     End Sub
 
 
-    Private Sub cbxMode_Autof_CheckedChanged(sender As Object, e As EventArgs) Handles cbxMode_Auto.CheckedChanged
+    Private Sub cbxMode_Auto_CheckedChanged(sender As Object, e As EventArgs) Handles cbxMode_Auto.CheckedChanged
     End Sub
 
     Private Sub tbxMaxTitleLeng_LostFocus(sender As Object, e As EventArgs) Handles tbxMaxTitleLeng.LostFocus
@@ -235,7 +235,7 @@ Partial Public Class FormMain
         frmUpdate.Show()
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles cbxUILanguage.CheckedChanged
+    Private Sub cbxUILanguage_CheckedChanged(sender As Object, e As EventArgs) Handles cbxUILanguage.CheckedChanged
     End Sub
 
 End Class

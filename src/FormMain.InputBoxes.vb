@@ -200,7 +200,7 @@ Partial Public Class FormMain
     ''' <summary>
     ''' Enabling or disabling the hand-text box also restarts the flow at Round1.
     ''' </summary>
-    Private Sub tbxText2_EnabledChanged(sender As Object, e As EventArgs) Handles tbxTextHand.EnabledChanged
+    Private Sub tbxTextHand_EnabledChanged(sender As Object, e As EventArgs) Handles tbxTextHand.EnabledChanged
 
         tbxProcessing.Text = ""
         theProcessStep = "Round1"

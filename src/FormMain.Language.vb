@@ -262,7 +262,7 @@ Partial Public Class FormMain
         End Try
     End Sub
 
-    Private Sub Button2_Click_3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFeedback.Click
+    Private Sub btnFeedback_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFeedback.Click
         ' Applies the current language again so the feedback window's captions match before it
         ' opens. This also saves the project and count again.
         cbxUILanguage_Click(sender, e)

@@ -253,7 +253,7 @@ Partial Public Class FormMain
         saveProj()
     End Sub
 
-    Private Sub tbxText_TextChanged_1(sender As Object, e As EventArgs) Handles tbxTextTras.TextChanged
+    Private Sub tbxTextTras_TextChanged(sender As Object, e As EventArgs) Handles tbxTextTras.TextChanged
 
     End Sub
 

@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices 'dll导入所需的命名空间
 Public Class fcPickWinRecRecieve
     Public theHandle As Integer
 
-    Private Sub frmFindRecRecieve_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
+    Private Sub fcPickWinRecRecieve_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
         ' Any mouse button picks the outlined window, and its handle is stored first.
         FormMain.catchFormHandle = theHandle
 

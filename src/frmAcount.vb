@@ -209,7 +209,7 @@ Public Class frmAcount
         End Try
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Try
             Dim theClient As New RestClient
             Dim theRequest As New RestRequest(FormMain.theRootURL & "logout/" & FormMain.theUserMail & "/" & FormMain.thePassWord)

@@ -4,7 +4,7 @@ Public Class frmPickWinRecShow
     Public theHandle As Integer
     Public theResFrm As New fcPickWinRecRecieve
 
-    Private Sub frmFindRecShow_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
+    Private Sub frmPickWinRecShow_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         ' Each edge is a 1-pixel panel, and only these lines show through the transparency-keyed
         ' background. Top and bottom start at 1 and are 2 narrower (200 wide gives 198), so they
         ' stay clear of the side panels.
@@ -37,7 +37,7 @@ Public Class frmPickWinRecShow
 
     End Sub
 
-    Private Sub frmFindRecShow_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
+    Private Sub frmPickWinRecShow_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
         ' The handle is copied before showing, so a click on the overlay reports the window this
         ' frame outlines.
         If Me.Visible Then

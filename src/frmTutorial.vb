@@ -73,11 +73,7 @@ Public Class frmTutorial
         Process.Start("https://videos.example/upload/video")
     End Sub
 
-    ''' <summary>
-    ''' The name says LinkLabel3, but the Handles clause binds this to llbQQq, so renaming the
-    ''' method is harmless.
-    ''' </summary>
-    Private Sub LinkLabel3_LinkClicked_3(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles llbQQq.LinkClicked
+    Private Sub llbQQq_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles llbQQq.LinkClicked
         Process.Start("https://qqgroup.example")
     End Sub
 End Class
