@@ -49,30 +49,30 @@ Partial Public Class FormMain
                             End If
                         Else
                             If Me.cbxUILanguage.Checked = True Then
-                                MsgBox(faneal & ia & "正在执行  音画匹配(您可调大““时间(秒)””重试)" & ja & ia & "开始执行", 0 + 0, faneal)
+                                MsgBox(faneal & ia & "正在执行  音画匹配(您可调大““时间(秒)””重试)" & ja & ia & "开始执行", vbOKOnly, faneal)
                             Else
-                                MsgBox(faneal & ia & "正在执行  音画匹配(您可调大““时间(秒)””重试)" & l & ia & "开始执行", 0 + 0, faneal)
+                                MsgBox(faneal & ia & "正在执行  音画匹配(您可调大““时间(秒)””重试)" & l & ia & "开始执行", vbOKOnly, faneal)
                             End If
                         End If
                     Else
                         If Me.cbxUILanguage.Checked = True Then
-                            MsgBox(faneal & ia & "““语音转写文本””不存在", 0 + 0, faneal)
+                            MsgBox(faneal & ia & "““语音转写文本””不存在", vbOKOnly, faneal)
                         Else
-                            MsgBox(faneal & ia & "““语音转写文本””不存在", 0 + 0, faneal)
+                            MsgBox(faneal & ia & "““语音转写文本””不存在", vbOKOnly, faneal)
                         End If
                     End If
                 Else
                     If Me.cbxUILanguage.Checked = True Then
-                        MsgBox(faneal & ia & "““音频文件””不存在", 0 + 0, faneal)
+                        MsgBox(faneal & ia & "““音频文件””不存在", vbOKOnly, faneal)
                     Else
-                        MsgBox(faneal & ia & "““音频文件””不存在", 0 + 0, faneal)
+                        MsgBox(faneal & ia & "““音频文件””不存在", vbOKOnly, faneal)
                     End If
                 End If
             Else
                 If Me.cbxUILanguage.Checked = True Then
-                    MsgBox(faneal & ia & "请先登录", 0 + 0, faneal)
+                    MsgBox(faneal & ia & "请先登录", vbOKOnly, faneal)
                 Else
-                    MsgBox(faneal & ia & "请先登录", 0 + 0, faneal)
+                    MsgBox(faneal & ia & "请先登录", vbOKOnly, faneal)
                 End If
             End If
         Catch ex As Exception
@@ -210,9 +210,9 @@ Partial Public Class FormMain
                 Me.tbxProcessing.Text = ""
                 theProcessStep = "0000"
                 If Me.cbxUILanguage.Checked = True Then
-                    MsgBox(faneal & ia & "发现项目Not OK,点击““重置””按钮重新建工程", 0 + 0, faneal)
+                    MsgBox(faneal & ia & "发现项目Not OK,点击““重置””按钮重新建工程", vbOKOnly, faneal)
                 Else
-                    MsgBox(faneal & ia & "发现项目Not OK,点击““重置””按钮重新建工程", 0 + 0, faneal)
+                    MsgBox(faneal & ia & "发现项目Not OK,点击““重置””按钮重新建工程", vbOKOnly, faneal)
                 End If
             End If
         Else
@@ -329,30 +329,30 @@ Partial Public Class FormMain
                                 theTd_TextToTitle2.Start()
                             Else
                                 If Me.cbxUILanguage.Checked = True Then
-                                    MsgBox(faneal & ia & "正在执行  制作标题(您可调大““时间(秒)””重试)" & ja & ia & "开始执行", 0 + 0, faneal)
+                                    MsgBox(faneal & ia & "正在执行  制作标题(您可调大““时间(秒)””重试)" & ja & ia & "开始执行", vbOKOnly, faneal)
                                 Else
-                                    MsgBox(faneal & ia & "正在执行  制作标题(您可调大““时间(秒)””重试)" & l & ia & "开始执行", 0 + 0, faneal)
+                                    MsgBox(faneal & ia & "正在执行  制作标题(您可调大““时间(秒)””重试)" & l & ia & "开始执行", vbOKOnly, faneal)
                                 End If
                             End If
                         Else
                             If Me.cbxUILanguage.Checked = True Then
-                                MsgBox(faneal & ia & "““标题输出文件夹””不存在" & ja & ia & "““试试断开/闭合 ““启动AI处理器””的开关后再来此按钮””", 0 + 0, faneal)
+                                MsgBox(faneal & ia & "““标题输出文件夹””不存在" & ja & ia & "““试试断开/闭合 ““启动AI处理器””的开关后再来此按钮””", vbOKOnly, faneal)
                             Else
-                                MsgBox(faneal & ia & "““标题输出文件夹””不存在" & l & ia & "““试试断开/闭合 ““启动AI处理器””的开关后再来此按钮””", 0 + 0, faneal)
+                                MsgBox(faneal & ia & "““标题输出文件夹””不存在" & l & ia & "““试试断开/闭合 ““启动AI处理器””的开关后再来此按钮””", vbOKOnly, faneal)
                             End If
                         End If
                     Else
                         If Me.cbxUILanguage.Checked = True Then
-                            MsgBox(faneal & ia & "““标题模板文件””不存在" & ja & ia & "在““标题设置””页里面选择““标题模板文件””后，再来此按钮““””", 0 + 0, faneal)
+                            MsgBox(faneal & ia & "““标题模板文件””不存在" & ja & ia & "在““标题设置””页里面选择““标题模板文件””后，再来此按钮““””", vbOKOnly, faneal)
                         Else
-                            MsgBox(faneal & ia & "““标题模板文件””不存在" & l & ia & "在““标题设置””页里面选择““标题模板文件””后，再来此按钮““””", 0 + 0, faneal)
+                            MsgBox(faneal & ia & "““标题模板文件””不存在" & l & ia & "在““标题设置””页里面选择““标题模板文件””后，再来此按钮““””", vbOKOnly, faneal)
                         End If
                     End If
                 Else
                     If Me.cbxUILanguage.Checked = True Then
-                        MsgBox(faneal & ia & "片段文件夹““Pice”” 中需有MP3片段可处理" & ja & ia & "注意看 状态提示信息，此按钮需在状态提示信息之后点击。", 0 + 0, faneal)
+                        MsgBox(faneal & ia & "片段文件夹““Pice”” 中需有MP3片段可处理" & ja & ia & "注意看 状态提示信息，此按钮需在状态提示信息之后点击。", vbOKOnly, faneal)
                     Else
-                        MsgBox(faneal & ia & "片段文件夹““Pice”” 中需有MP3片段可处理" & l & ia & "注意看 状态提示信息，此按钮需在状态提示信息之后点击。", 0 + 0, faneal)
+                        MsgBox(faneal & ia & "片段文件夹““Pice”” 中需有MP3片段可处理" & l & ia & "注意看 状态提示信息，此按钮需在状态提示信息之后点击。", vbOKOnly, faneal)
                     End If
                 End If
             Else
@@ -364,30 +364,30 @@ Partial Public Class FormMain
                                 TextToTitle()
                             Else
                                 If Me.cbxUILanguage.Checked = True Then
-                                    MsgBox(faneal & ia & "正在执行  制作标题(您可调大““时间(秒)””重试)" & ja & ia & "开始执行", 0 + 0, faneal)
+                                    MsgBox(faneal & ia & "正在执行  制作标题(您可调大““时间(秒)””重试)" & ja & ia & "开始执行", vbOKOnly, faneal)
                                 Else
-                                    MsgBox(faneal & ia & "正在执行  制作标题(您可调大““时间(秒)””重试)" & l & ia & "开始执行", 0 + 0, faneal)
+                                    MsgBox(faneal & ia & "正在执行  制作标题(您可调大““时间(秒)””重试)" & l & ia & "开始执行", vbOKOnly, faneal)
                                 End If
                             End If
                         Else
                             If Me.cbxUILanguage.Checked = True Then
-                                MsgBox(faneal & ia & "““标题输出文件夹””不存在" & ja & ia & "““试试断开/闭合 ““启动AI处理器””的开关后再来此按钮””", 0 + 0, faneal)
+                                MsgBox(faneal & ia & "““标题输出文件夹””不存在" & ja & ia & "““试试断开/闭合 ““启动AI处理器””的开关后再来此按钮””", vbOKOnly, faneal)
                             Else
-                                MsgBox(faneal & ia & "““标题输出文件夹””不存在" & l & ia & "““试试断开/闭合 ““启动AI处理器””的开关后再来此按钮””", 0 + 0, faneal)
+                                MsgBox(faneal & ia & "““标题输出文件夹””不存在" & l & ia & "““试试断开/闭合 ““启动AI处理器””的开关后再来此按钮””", vbOKOnly, faneal)
                             End If
                         End If
                     Else
                         If Me.cbxUILanguage.Checked = True Then
-                            MsgBox(faneal & ia & "““标题模板文件””不存在" & ja & ia & "在““标题设置””页里面选择““标题模板文件””后，再来此按钮““””", 0 + 0, faneal)
+                            MsgBox(faneal & ia & "““标题模板文件””不存在" & ja & ia & "在““标题设置””页里面选择““标题模板文件””后，再来此按钮““””", vbOKOnly, faneal)
                         Else
-                            MsgBox(faneal & ia & "““标题模板文件””不存在" & l & ia & "在““标题设置””页里面选择““标题模板文件””后，再来此按钮““””", 0 + 0, faneal)
+                            MsgBox(faneal & ia & "““标题模板文件””不存在" & l & ia & "在““标题设置””页里面选择““标题模板文件””后，再来此按钮““””", vbOKOnly, faneal)
                         End If
                     End If
                 Else
                     If Me.cbxUILanguage.Checked = True Then
-                        MsgBox(faneal & ia & "““解说词TXT文件””不存在" & ja & ia & "开创作者权限““点此选择片’ 解说词TXT文件’在解说词””", 0 + 0, faneal)
+                        MsgBox(faneal & ia & "““解说词TXT文件””不存在" & ja & ia & "开创作者权限““点此选择片’ 解说词TXT文件’在解说词””", vbOKOnly, faneal)
                     Else
-                        MsgBox(faneal & ia & "““解说词TXT文件””不存在" & l & ia & "开创作者权限““点此选择片’ 解说词TXT文件’在解说词””", 0 + 0, faneal)
+                        MsgBox(faneal & ia & "““解说词TXT文件””不存在" & l & ia & "开创作者权限““点此选择片’ 解说词TXT文件’在解说词””", vbOKOnly, faneal)
                     End If
                 End If
             End If
@@ -426,16 +426,16 @@ Partial Public Class FormMain
                     theTd_TitleToTrack2.Start()
                 Else
                     If Me.cbxUILanguage.Checked = True Then
-                        MsgBox(faneal & ia & "正在执行  标题轨道(您可调大““时间(秒)””重试)" & ja & ia & "开始执行", 0 + 0, faneal)
+                        MsgBox(faneal & ia & "正在执行  标题轨道(您可调大““时间(秒)””重试)" & ja & ia & "开始执行", vbOKOnly, faneal)
                     Else
-                        MsgBox(faneal & ia & "正在执行  标题轨道(您可调大““时间(秒)””重试)" & l & ia & "开始执行", 0 + 0, faneal)
+                        MsgBox(faneal & ia & "正在执行  标题轨道(您可调大““时间(秒)””重试)" & l & ia & "开始执行", vbOKOnly, faneal)
                     End If
                 End If
             Else
                 If Me.cbxUILanguage.Checked = True Then
-                    MsgBox(faneal & ia & "标题文件夹中需有标题，才可以做开片轨道", 0 + 0, faneal)
+                    MsgBox(faneal & ia & "标题文件夹中需有标题，才可以做开片轨道", vbOKOnly, faneal)
                 Else
-                    MsgBox(faneal & ia & "标题文件夹中需有标题，才可以做开片轨道", 0 + 0, faneal)
+                    MsgBox(faneal & ia & "标题文件夹中需有标题，才可以做开片轨道", vbOKOnly, faneal)
                 End If
             End If
 
