@@ -13,10 +13,10 @@ Partial Public Class FormMain
             ' run is in progress.
             If theTd_SplitAudioToPice_State <> 1 And theTd_PiceToText_State <> 1 And
                 theTd_TextToTitle_State <> 1 And theTd_TitleToTrack_State <> 1 Then
-                Dim theTdt_1 As New Thread(AddressOf SplitAudioToPice2)
-                Dim theTdt_2 As New Thread(AddressOf RunPiceToTextAgain)
-                Dim theTdt_3 As New Thread(AddressOf TextToTitle2)
-                Dim theTdt_4 As New Thread(AddressOf TitleToTrack2)
+                Dim theSplitThread As New Thread(AddressOf SplitAudioToPice2)
+                Dim theRecognitionThread As New Thread(AddressOf RunPiceToTextAgain)
+                Dim theTitleThread As New Thread(AddressOf TextToTitle2)
+                Dim theTrackThread As New Thread(AddressOf TitleToTrack2)
                 theTd_SplitAudioToPice_State = 1
                 theTd_PiceToText_State = 1
                 theTd_TextToTitle_State = 1
@@ -47,25 +47,25 @@ Partial Public Class FormMain
                         ' "<audio>.azure.txt" file exists beside the audio; otherwise the saved
                         ' result is reused and the first two stages are skipped.
                         If cbxReRecognite.Checked = True Or File.Exists(Trim(tbxWav.Text) & ".azure.txt") = False Then
-                            theTdt_1.Start()
-                            theTdt_1.Join()
+                            theSplitThread.Start()
+                            theSplitThread.Join()
                             theTd_SplitAudioToPice_State = 2
                             ' goOnOff is checked after each joined stage, and a False value stops
                             ' every later stage.
                             If goOnOff = True Then
-                                theTdt_2.Start()
-                                theTdt_2.Join()
+                                theRecognitionThread.Start()
+                                theRecognitionThread.Join()
                                 theTd_PiceToText_State = 2
                             End If
                         End If
                         If goOnOff = True Then
-                            theTdt_3.Start()
-                            theTdt_3.Join()
+                            theTitleThread.Start()
+                            theTitleThread.Join()
                             theTd_TextToTitle_State = 2
                             If goOnOff = True Then
                                 ' The track stage is started but not joined, so the handler
                                 ' carries on while it runs.
-                                theTdt_4.Start()
+                                theTrackThread.Start()
                                 theTd_TitleToTrack_State = 2
                             Else
                                 ' goOnOff is set back to True so that this run's stop does not
@@ -103,11 +103,11 @@ Partial Public Class FormMain
                             MsgBox("请输入有效的稿子文件！", MsgBoxStyle.OkOnly, "Error")
                         End If
                     Else
-                        theTdt_3.Start()
-                        theTdt_3.Join()
+                        theTitleThread.Start()
+                        theTitleThread.Join()
                         theTd_TextToTitle_State = 2
 
-                        theTdt_4.Start()
+                        theTrackThread.Start()
                         theTd_TitleToTrack_State = 2
                     End If
                 ElseIf cbxMode_Mix.Checked Then
@@ -131,12 +131,12 @@ Partial Public Class FormMain
                         End If
                     Else
                         If cbxReRecognite.Checked = True Or File.Exists(Trim(tbxWav.Text) & ".azure.txt") = False Then
-                            theTdt_1.Start()
-                            theTdt_1.Join()
+                            theSplitThread.Start()
+                            theSplitThread.Join()
                             theTd_SplitAudioToPice_State = 2
                             If goOnOff = True Then
-                                theTdt_2.Start()
-                                theTdt_2.Join()
+                                theRecognitionThread.Start()
+                                theRecognitionThread.Join()
                                 theTd_PiceToText_State = 2
                             End If
                         End If
@@ -145,11 +145,11 @@ Partial Public Class FormMain
                             ' False goOnOff after revising skips both title stages.
                             TextRevise()
                             If goOnOff = True Then
-                                theTdt_3.Start()
-                                theTdt_3.Join()
+                                theTitleThread.Start()
+                                theTitleThread.Join()
                                 theTd_TextToTitle_State = 2
                                 If goOnOff = True Then
-                                    theTdt_4.Start()
+                                    theTrackThread.Start()
                                     theTd_TitleToTrack_State = 2
                                 Else
                                     goOnOff = True
@@ -183,11 +183,11 @@ Partial Public Class FormMain
                             MsgBox("请输入有效的稿子文件！", MsgBoxStyle.OkOnly, "Error")
                         End If
                     Else
-                        theTdt_3.Start()
-                        theTdt_3.Join()
+                        theTitleThread.Start()
+                        theTitleThread.Join()
                         theTd_TextToTitle_State = 2
 
-                        theTdt_4.Start()
+                        theTrackThread.Start()
                         theTd_TitleToTrack_State = 2
                     End If
                 End If
