@@ -46,15 +46,15 @@ Partial Public Class FormMain
         Else
             tbxProcessing.Text = "Various packet matching and submitting cloud server..."
         End If
-        Dim thread1 As New Thread(AddressOf RunShowConnect)
-        thread1.Start()
-        Dim thread2 As New Thread(AddressOf RunShowRecognition)
-        Dim thread3 As New Thread(AddressOf RunShowText)
+        Dim theConnectThread As New Thread(AddressOf RunShowConnect)
+        theConnectThread.Start()
+        Dim theRecognitionThread As New Thread(AddressOf RunShowRecognition)
+        Dim theTextThread As New Thread(AddressOf RunShowText)
         thePiceNum = strA.Length
         ' k = -1 uploads the fixed wav under the startup path. Its reply is awaited but not
         ' parsed, and no progress is shown for it.
         For k As Integer = -1 To strA.Length - 1
-            Dim tTryNumer = 0
+            Dim tFailNumber = 0
             Do
                 Try
                     '当上传第2个服务器时，才刷新上传第1个服务器的进度条
@@ -62,7 +62,7 @@ Partial Public Class FormMain
                         ' The bar is set to 100 before the Join, and the bar loops below all end
                         ' once Value reaches 100.
                         pgbProcessing.Value = 100
-                        thread1.Join()
+                        theConnectThread.Join()
                         If cbxUILanguage.Checked = True Then
                             tbxProcessing.Text = "正在识别音频内容..."
                         Else
@@ -71,9 +71,9 @@ Partial Public Class FormMain
                         Waiting(1)
                         pgbProcessing.Value = 0
                         pgbProcessing_Value_Float = pgbProcessing.Value
-                        ' With fewer than two pieces k never reaches 1, so thread1 is not joined
-                        ' here and thread2 and thread3 never start.
-                        thread2.Start()
+                        ' With fewer than two pieces k never reaches 1, so theConnectThread is not
+                        ' joined here and theRecognitionThread and theTextThread never start.
+                        theRecognitionThread.Start()
                     End If
                     '记录已处理的分片数量
                     If k > -1 Then
@@ -104,10 +104,8 @@ Partial Public Class FormMain
                     ' in a row shows the message and ends the function, leaving later pieces
                     ' unprocessed.
                     Do Until tEchoFlag = True
-                        Dim tIAT_Url As String
                         Dim client As New RestClient()
-                        tIAT_Url = theRootURL & theIATRemoteURL
-                        Dim request As New RestRequest(tIAT_Url, Method.POST)
+                        Dim request As New RestRequest(theRootURL & theIATRemoteURL, Method.POST)
                         request.AddHeader("Accept-Encoding", "identity")
                         request.AddParameter("theUserMail", Trim(theUserMail))
                         request.AddParameter("useType", Trim(useType))
@@ -191,8 +189,7 @@ Partial Public Class FormMain
 
                                             theReg = New Regex(",ed\:(\d{1,}$)")
                                             theMatches = theReg.Matches(theWord)
-                                            Dim theWordArr As ArrayList = New ArrayList
-                                            theWordArr = getBetweens(theWord, """w"":""", """")
+                                            Dim theWordArr As ArrayList = getBetweens(theWord, """w"":""", """")
                                             Dim totalWordNumer As Integer = 0
                                             For jj As Integer = 0 To theWordArr.Count - 1
                                                 totalWordNumer += theWordArr.Item(jj).Length
@@ -337,7 +334,7 @@ Partial Public Class FormMain
 
                                     tEchoFlag = True
                                     If k = 1 Then
-                                        thread3.Start()
+                                        theTextThread.Start()
                                     End If
                                 Else
                                     tEchoFlag = False
@@ -384,11 +381,11 @@ Partial Public Class FormMain
 
                     tFlag = True
 
-                    tTryNumer = 0
+                    tFailNumber = 0
                 Catch ex As Exception
                     ' Any exception redoes the whole piece, upload included, after Waiting(0.25).
                     ' The seventh failure in a row shows the message and ends the function.
-                    If tTryNumer > 5 Then
+                    If tFailNumber > 5 Then
                         If cbxUILanguage.Checked = True Then
                             MsgBox("抱歉，您的网络断开，稍后处理...", MsgBoxStyle.OkOnly, "连接断开")
                         Else
@@ -397,7 +394,7 @@ Partial Public Class FormMain
 
                         Exit Function
                     End If
-                    tTryNumer += 1
+                    tFailNumber += 1
                     tFlag = False
                     Waiting(0.25)
                 End Try
