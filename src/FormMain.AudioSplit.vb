@@ -277,11 +277,11 @@ Partial Public Class FormMain
             Split_To_Pice.Start()
 
 
-            Dim Piceale_Audio_LongAll As Single = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath & ConverterFiles.ExeFileName, tbxWav.Text)
+            Dim theAudioDuration As Single = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath & ConverterFiles.ExeFileName, tbxWav.Text)
             While goOnActionTrack = False
                 'How about Theere is still remant is less than 1 minute
-                If Piceale_Audio_LongAll - theStartDot < 60 Then
-                    thePiceTimeLong = Piceale_Audio_LongAll - theStartDot
+                If theAudioDuration - theStartDot < 60 Then
+                    thePiceTimeLong = theAudioDuration - theStartDot
                     goOnActionTrack = True
                 End If
 
@@ -332,23 +332,19 @@ Partial Public Class FormMain
                     useType = "使用时间无限版"
                 Else
                     'There are two case. first is process half of the PICE, Secord one, it is the last pice.
-                    Try
-                        ' An error on the final piece fails the whole split, through the outer
-                        ' Catch, before the end marker is written.
-                        SplitAudioWithFfmpeg(Application.StartupPath & ConverterFiles.ExeFileName, Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & theWavDir & CStr(thePiceNum) & ".txt", goOnActionTrack, True)
-                        SplitAudioWithFfmpeg(Application.StartupPath & ConverterFiles.ExeFileName, Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & theWavDir & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
-                        Dim writerR As New StreamWriter(tbxWav.Text & theWavDir & CStr(thePiceNum) & ".theUsedTime")
-                        writerR.Write(theStartDot)
-                        writerR.Close()
-                    Catch ex As Exception
-                        Throw
-                    End Try
+                    ' An error on the final piece fails the whole split, through the outer Catch,
+                    ' before the end marker is written.
+                    SplitAudioWithFfmpeg(Application.StartupPath & ConverterFiles.ExeFileName, Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & theWavDir & CStr(thePiceNum) & ".txt", goOnActionTrack, True)
+                    SplitAudioWithFfmpeg(Application.StartupPath & ConverterFiles.ExeFileName, Trim(tbxWav.Text), theStartDot, thePiceTimeLong, tbxWav.Text & theWavDir & CStr(thePiceNum) & ".wav", goOnActionTrack, False)
+                    Dim writerR As New StreamWriter(tbxWav.Text & theWavDir & CStr(thePiceNum) & ".theUsedTime")
+                    writerR.Write(theStartDot)
+                    writerR.Close()
                 End If
 
                 ' Until the final piece, thePiceTimeLong is still 55, not the real piece length,
                 ' so the sum can pass the total. For example, (79.34 + 55) / 100 * 100 gives 134,
                 ' which is clamped to 100.
-                Dim curr As Integer = Int((theStartDot + thePiceTimeLong) / Piceale_Audio_LongAll * 100)
+                Dim curr As Integer = Int((theStartDot + thePiceTimeLong) / theAudioDuration * 100)
                 If curr > 100 Then
                     curr = 100
                 End If

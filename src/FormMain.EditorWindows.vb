@@ -270,23 +270,19 @@ Partial Public Class FormMain
     End Function
 
     Public Function UploadFilePost(postUrl As String, postFilepath As String, filePostname As String, postDataStr As String) As String
-        Try
-            Dim client As New RestClient()
-            Dim request As New RestRequest(postUrl, Method.POST)
-            request.AddHeader("Content-Type", "application/json")
-            ' The file and title are attached only when the path exists. Otherwise the request is
-            ' still sent, with no body.
-            If postFilepath IsNot Nothing And System.IO.File.Exists(postFilepath) = True Then
-                request.AddFile(filePostname, postFilepath)
-                request.AddParameter("title", postDataStr)
-            End If
-            ' Timeout is in milliseconds: 60 seconds.
-            client.Timeout = 60000
-            Dim response As IRestResponse = client.Execute(request)
-            Return response.Content
-        Catch ex As Exception
-            Throw ex
-        End Try
+        Dim client As New RestClient()
+        Dim request As New RestRequest(postUrl, Method.POST)
+        request.AddHeader("Content-Type", "application/json")
+        ' The file and title are attached only when the path exists. Otherwise the request is
+        ' still sent, with no body.
+        If postFilepath IsNot Nothing And System.IO.File.Exists(postFilepath) = True Then
+            request.AddFile(filePostname, postFilepath)
+            request.AddParameter("title", postDataStr)
+        End If
+        ' Timeout is in milliseconds: 60 seconds.
+        client.Timeout = 60000
+        Dim response As IRestResponse = client.Execute(request)
+        Return response.Content
     End Function
 
     Public Shared Function executeCMD_getINFO(theCDPath As String, Command As String) As String
