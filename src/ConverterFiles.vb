@@ -1,7 +1,7 @@
 ''' <summary>
-''' File names of the converter beside the exe and of what GetAudioDales makes with it: the
-''' waveform picture it draws (written and then read under the same name), the two marked copies
-''' and the CSV extension.
+''' The converter beside the exe, which the split, getMaxSplitTime and GetAudioDales run, and the
+''' file names of what GetAudioDales makes with it: the waveform picture it draws (written and
+''' then read under the same name), the two marked copies and the CSV extension.
 ''' </summary>
 Module ConverterFiles
     Public Const ExeFileName As String = "\broken.mp4"
